@@ -1,0 +1,50 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SplitContainer1 As SplitContainer
+    Friend WithEvents btnRapor As Button
+    Friend WithEvents btnHesapla As Button
+    Friend WithEvents txtOlcek As TextBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents btnYeniBlokEkle As Button
+    Friend WithEvents btnBinaNoktaEkle As Button
+    Friend WithEvents btnArsaNoktaEkle As Button
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents btnZoomOut As Button
+    Friend WithEvents btnZoomIn As Button
+    Friend WithEvents btnZoomExtends As Button
+    Friend WithEvents btnTemizle As Button
+    Friend WithEvents btnDXFYukle As Button
+    Friend WithEvents Panel_Vaziyet As Panel
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents DosyaToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents YeniToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents AcToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents KaydetToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents FarkliKaydetToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CIKToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents btnNesneTasi As Button
+    Friend WithEvents TxtKaziMiktari As TextBox
+    Friend WithEvents Label3 As Label
+    Friend WithEvents TxtDolguMiktari As TextBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents DurumBilgi As StatusStrip
+    Friend WithEvents Hangiislemde As ToolStripStatusLabel
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents HakkındaToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents HakkindaToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents wwwwelvevel As LinkLabel
+    Friend WithEvents wwwzalvovia As LinkLabel
+    Friend WithEvents PROJEBİLGİLERİToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ProjeBilgileriniGirToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents MuellifBilgileriToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents btnDXFExport As Button
+    Friend WithEvents WwwzalvovianetToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents WwwwelvevelcomToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents dgNOKTALAR As DataGridView
+    Friend WithEvents chkDuzenlemeKorumali As CheckBox
+    Friend WithEvents NoktaKimin As DataGridViewTextBoxColumn
+    Friend WithEvents NoktaNo As DataGridViewTextBoxColumn
+End Class
