@@ -261,7 +261,7 @@ Partial Public Class Form1
             ' and the first match is taken. It can be Nothing, in which case undo restores only
             ' the coordinate.
             Dim noktaVerisi As NoktaBilgisi = noktaBilgileri.FirstOrDefault(
-            Function(n) n.Tip = tip AndAlso
+            Function(n) n.NoktaTipi = tip AndAlso
                     Math.Abs(n.X - silinenNokta.X) < 0.1 AndAlso
                     Math.Abs(n.Y - silinenNokta.Y) < 0.1)
 
@@ -545,11 +545,11 @@ Partial Public Class Form1
 
             ' Only "YAP" and "YAPMA", after trimming, change the setting. Any other value keeps
             ' the current menu text and OTOMATIKGUNCELLEMEKONTROLU.
-            If Not String.IsNullOrEmpty(bilgiler.acilistaGun) Then
-                If bilgiler.acilistaGun.Trim() = "YAPMA" Then
+            If Not String.IsNullOrEmpty(bilgiler.GuncellemeKontrolu) Then
+                If bilgiler.GuncellemeKontrolu.Trim() = "YAPMA" Then
                     AcilistaGuncellemeAyarToolStripMenuItem.Text = "Açılışta güncelleme KAPALI"
                     OTOMATIKGUNCELLEMEKONTROLU = "YAPMA"
-                ElseIf bilgiler.acilistaGun.Trim() = "YAP" Then
+                ElseIf bilgiler.GuncellemeKontrolu.Trim() = "YAP" Then
                     AcilistaGuncellemeAyarToolStripMenuItem.Text = "Açılışta güncelleme AÇIK"
                     OTOMATIKGUNCELLEMEKONTROLU = "YAP"
                 End If

@@ -95,13 +95,17 @@ Partial Public Class Form1
     End Sub
 
     Private Sub NoktaTablosunuDoldur()
+        ' Filling the table is not a level edit: CellValueChanged ignores the rows added here.
+        tabloDolduruluyor = True
         ' Tabloyu temizle
         dgNOKTALAR.Rows.Clear()
 
         ' Önce arsa noktalarını ekle
         Dim arsaNoktaSayisi As Integer = 1
         ' Plot rows come first, and numbering restarts at 1 for plot points and for each block.
+        ' Each point keeps the number of its row in NoktaNo, so the row finds its point again.
         For Each nokta In noktaBilgileri.Where(Function(n) n.NoktaTipi = "Arsa")
+            nokta.NoktaNo = arsaNoktaSayisi
             dgNOKTALAR.Rows.Add("ARSA",
                                arsaNoktaSayisi,
                                nokta.X.ToString("F2"),
@@ -116,6 +120,7 @@ Partial Public Class Form1
             Dim binaNoktaSayisi As Integer = 1
             For Each nokta In noktaBilgileri.Where(Function(n) n.NoktaTipi = "Bina" AndAlso
                                                      n.BlokAdi = blokAdi)
+                nokta.NoktaNo = binaNoktaSayisi
                 dgNOKTALAR.Rows.Add(blokAdi,
                                    binaNoktaSayisi,
                                    nokta.X.ToString("F2"),
@@ -125,6 +130,7 @@ Partial Public Class Form1
                 binaNoktaSayisi += 1
             Next
         Next
+        tabloDolduruluyor = False
     End Sub
 
     Private Sub chkDuzenlemeKorumali_CheckedChanged(sender As Object, e As EventArgs) Handles chkDuzenlemeKorumali.CheckedChanged
@@ -170,9 +176,8 @@ Partial Public Class Form1
 
                 Dim secilenNokta = noktaBilgileri.FirstOrDefault(
                 Function(n)
-                    ' The table shows a per-group running counter in the number column, not the
-                    ' stored NoktaNo. A row is found here only when the point's NoktaNo equals its
-                    ' 1-based position within its plot or block group.
+                    ' The number column shows each point's NoktaNo, its 1-based position within
+                    ' its plot or block group as set by NoktaTablosunuDoldur.
                     Return (n.NoktaTipi = "Arsa" AndAlso $"Arsa {n.NoktaNo}" = aranacakNokta) OrElse
                            (n.NoktaTipi = "Bina" AndAlso $"{n.BlokAdi} {n.NoktaNo}. Nokta" = aranacakNokta)
                 End Function)
@@ -217,7 +222,7 @@ Partial Public Class Form1
 
     Private Sub dgNOKTALAR_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles dgNOKTALAR.CellValueChanged
         ' Kot değişikliklerini işle ve kaydet
-        If e.RowIndex >= 0 AndAlso
+        If Not tabloDolduruluyor AndAlso e.RowIndex >= 0 AndAlso
        (e.ColumnIndex = dgNOKTALAR.Columns("TabiZeminKotu").Index OrElse
         e.ColumnIndex = dgNOKTALAR.Columns("TesviyeKotu").Index) Then
 
@@ -239,8 +244,7 @@ Partial Public Class Form1
                 ' Nokta bilgisini bul
                 Dim guncellenecekNokta = noktaBilgileri.FirstOrDefault(
                 Function(n)
-                    ' This uses the same label matching as the selection handler. A row whose
-                    ' counter differs from the stored NoktaNo ends in the "not found" message.
+                    ' This uses the same label matching as the selection handler.
                     Return (n.NoktaTipi = "Arsa" AndAlso $"Arsa {n.NoktaNo}" = aranacakNokta) OrElse
                            (n.NoktaTipi = "Bina" AndAlso $"{n.BlokAdi} {n.NoktaNo}. Nokta" = aranacakNokta)
                 End Function)

@@ -100,10 +100,11 @@ Partial Public Class Form1
     Private blokTextWorldPositions As New Dictionary(Of String, PointF)
 
     Private gectimi As Boolean = False
+    Private tabloDolduruluyor As Boolean = False
     ''' <summary>
     ''' This is a stack, so the last recorded point action is the first one taken back.
     ''' </summary>
-    Private noktaGecmisi As Stack(Of (IslemTipi As IslemTipi, NoktaAdi As String, OnckiPos As PointF, OnceKiListeIndex As Integer, OnceKiNoktaBilgisi As NoktaBilgisi, SonraKiNoktaBilgisi As NoktaBilgisi, VarsaBlokAdiSonraki As (Double, Double)))
+    Private noktaGecmisi As Stack(Of (islemTipi As IslemTipi, tip As String, nokta As PointF, index As Integer, noktaVerisi As NoktaBilgisi, noktaVerisiEski As NoktaBilgisi, eskiKotlar As (TabiiZeminKotu As Double, TesviyeKotu As Double)))
 
     ''' <summary>
     ''' InitializeComponent creates the controls, so it must run before any of them is used.

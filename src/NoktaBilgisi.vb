@@ -3,6 +3,7 @@
 ''' </summary>
 Public Class NoktaBilgisi
     Public Property NoktaAdi As String = ""
+    Public Property NoktaNo As Integer = 0
     Public Property X As Double = 0.0
     Public Property Y As Double = 0.0
     Public Property TabiiZeminKotu As Double = 0.0
