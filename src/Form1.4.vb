@@ -185,15 +185,18 @@ Partial Public Class Form1
             End If
         Next
 
-        ' Bina noktalarını kontrol et
-        For i As Integer = 0 To binaNoktalari.Count - 1
-            Dim binaNoktasi = binaNoktalari(i)
-            Dim binaScreen = WorldToScreen(binaNoktasi, centerX, centerY)
-            Dim tiklanan = WorldToScreen(worldPoint, centerX, centerY)
+        ' Bina noktalarını kontrol et; bulunan noktanın bloğu mevcut blok olur
+        For Each blok In binaBloklari
+            For i As Integer = 0 To blok.Value.Count - 1
+                Dim binaNoktasi = blok.Value(i)
+                Dim binaScreen = WorldToScreen(binaNoktasi, centerX, centerY)
+                Dim tiklanan = WorldToScreen(worldPoint, centerX, centerY)
 
-            If GetDistance(binaScreen, tiklanan) <= 8 Then ' 8 piksel tolerans
-                Return (True, "Bina", i)
-            End If
+                If GetDistance(binaScreen, tiklanan) <= 8 Then ' 8 piksel tolerans
+                    mevcutBinaBlokAdi = blok.Key
+                    Return (True, "Bina", i)
+                End If
+            Next
         Next
 
         Return (False, "", -1)
@@ -203,7 +206,7 @@ Partial Public Class Form1
     ''' Seçilen nokta için nokta editör formunu gösterir.
     ''' </summary>
     Private Sub ShowNoktaEditor(tip As String, index As Integer)
-        Dim noktaListesi = If(tip = "Arsa", arsaNoktalari, binaNoktalari)
+        Dim noktaListesi = If(tip = "Arsa", arsaNoktalari, binaBloklari(mevcutBinaBlokAdi))
         Dim noktaAdi = If(tip = "Arsa", $"Arsa {index + 1}", $"{mevcutBinaBlokAdi} {index + 1}. Nokta")
 
         ' Yerel nokta ve nokta bilgisi

@@ -251,7 +251,7 @@ Partial Public Class Form1
 
     Private Sub SilNokta(tip As String, index As Integer)
         ' Any tip other than "Arsa" is treated as a building point.
-        Dim noktaListesi As List(Of PointF) = If(tip = "Arsa", arsaNoktalari, binaNoktalari)
+        Dim noktaListesi As List(Of PointF) = If(tip = "Arsa", arsaNoktalari, binaBloklari(mevcutBinaBlokAdi))
 
         ' An index out of range does nothing and records no history.
         If index >= 0 AndAlso index < noktaListesi.Count Then
@@ -332,7 +332,10 @@ Partial Public Class Form1
                     End If
 
                     If sonIslem.noktaVerisi IsNot Nothing Then
-                        noktaBilgileri.Add(sonIslem.noktaVerisi)
+                        ' The record goes back to the same place among its plot's or block's records,
+                        ' since the calculation takes the outline in the records' order.
+                        Dim grup = noktaBilgileri.Where(Function(n) n.NoktaTipi = sonIslem.noktaVerisi.NoktaTipi AndAlso n.BlokAdi = sonIslem.noktaVerisi.BlokAdi).ToList()
+                        noktaBilgileri.Insert(If(sonIslem.index < grup.Count, noktaBilgileri.IndexOf(grup(sonIslem.index)), noktaBilgileri.Count), sonIslem.noktaVerisi)
                     End If
 
                     Hangiislemde.Text = "Nokta silme işlemi geri alındı."

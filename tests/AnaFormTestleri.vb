@@ -82,4 +82,27 @@ Public Class AnaFormTestleri
                  End Sub, Kotlar(4, "100.123", "100").Concat({Dugme(DialogResult.Yes)}).ToArray())
         Assert.DoesNotContain(UI.Diyaloglar, Function(d) d.Contains("bulunamadı"))
     End Sub
+
+    <Fact>
+    Public Sub Bina_noktasi_sag_tikla_silinir_ve_ctrl_z_ile_yerine_doner()
+        Calistir(Sub()
+                     Using f = AnaForm.Ac()
+                         ArsaVeBlok(f)
+                         Dim blok = CType(Alan(f, "binaBloklari"), SortedDictionary(Of String, List(Of PointF)))("A Blok")
+                         Dim noktalar = CType(Alan(f, "noktaBilgileri"), List(Of NoktaBilgisi))
+                         f.btnNesneTasi.PerformClick()
+                         f.btnNesneTasi.PerformClick()
+                         Tikla(f, MouseButtons.Right, 30, 30)
+                         Assert.Equal(3, blok.Count)
+                         Assert.DoesNotContain(noktalar, Function(n) n.NoktaTipi = "Bina" AndAlso n.X = 30 AndAlso n.Y = 30)
+                         ' Garden (1600 - 200) x 1, block triangle 200 x 2.
+                         Assert.Equal($"{1800.0:F2} m³", f.TxtKaziMiktari.Text)
+                         Cagir(f, "Form1_KeyDown", f, New KeyEventArgs(Keys.Control Or Keys.Z))
+                         Assert.Equal(New PointF(30, 30), blok(2))
+                         Assert.Contains(noktalar, Function(n) n.BlokAdi = "A Blok" AndAlso n.X = 30 AndAlso n.Y = 30 AndAlso n.TabiiZeminKotu = 100)
+                         Assert.Equal($"{2000.0:F2} m³", f.TxtKaziMiktari.Text)
+                     End Using
+                 End Sub, ArsaVeBlokYanitlari().Concat({Dugme(DialogResult.Yes)}).ToArray())
+        Assert.Contains("Bina noktasını silmek", UI.Diyaloglar.Last())
+    End Sub
 End Class
