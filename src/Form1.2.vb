@@ -513,6 +513,19 @@ Partial Public Class Form1
         End Using
 
         CalculateDrawingBounds()
+
+        ' dxfData keeps the drawing for the project file, ZOOMEXTENDS and the report.
+        dxfData = New DXFData() With {.MinX = dxfMinX, .MaxX = dxfMaxX, .MinY = dxfMinY, .MaxY = dxfMaxY}
+        For Each entity In entities
+            Select Case entity.Type
+                Case EntityType.LINE
+                    If entity.Points.Count >= 2 Then dxfData.Lines.Add(New DXLine With {.StartX = entity.Points(0).X, .StartY = entity.Points(0).Y, .EndX = entity.Points(1).X, .EndY = entity.Points(1).Y})
+                Case EntityType.CIRCLE
+                    dxfData.Circles.Add(New DXCircle With {.CenterX = entity.CenterX, .CenterY = entity.CenterY, .Radius = entity.Radius})
+                Case EntityType.POLYLINE
+                    dxfData.Polylines.Add(New DXPolyline With {.Points = entity.Points.Select(Function(p) New PointF(CSng(p.X), CSng(p.Y))).ToList()})
+            End Select
+        Next
     End Sub
 
     Private Sub UpdateDrawingBounds(ByVal x As Double, ByVal y As Double)

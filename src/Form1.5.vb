@@ -64,7 +64,6 @@ Partial Public Class Form1
                     Dim raw As Double
                     If Double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, raw) Then
                         Dim x As Double = raw * cevrimKatsayisi
-                        UpdateDrawingBounds(x, 0)
                         Select Case currentEntity.Type
                             Case EntityType.LINE
                                 ' X and Y of the start point come as separate records. Whichever
@@ -90,7 +89,6 @@ Partial Public Class Form1
                     Dim raw As Double
                     If Double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, raw) Then
                         Dim y As Double = raw * cevrimKatsayisi
-                        UpdateDrawingBounds(0, y)
                         Select Case currentEntity.Type
                             Case EntityType.LINE
                                 If currentEntity.Points.Count = 0 Then
@@ -113,7 +111,6 @@ Partial Public Class Form1
                     Dim raw As Double
                     If Double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, raw) Then
                         Dim x As Double = raw * cevrimKatsayisi
-                        UpdateDrawingBounds(x, 0)
                         ' Points(1) is the end point only when code 10 or 20 has already created
                         ' Points(0), which is the order DXF files write them in.
                         If currentEntity.Points.Count < 2 Then
@@ -129,7 +126,6 @@ Partial Public Class Form1
                     Dim raw As Double
                     If Double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, raw) Then
                         Dim y As Double = raw * cevrimKatsayisi
-                        UpdateDrawingBounds(0, y)
                         If currentEntity.Points.Count < 2 Then
                             currentEntity.Points.Add(New PointD(0, y))
                         Else

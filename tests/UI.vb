@@ -102,6 +102,14 @@ Public Module UI
                End Sub
     End Function
 
+    ''' <summary>Ticks the radio button with the given text, then presses the accept button.</summary>
+    Public Function Sec(metin As String) As Action(Of Form)
+        Return Sub(f)
+                   Kontroller(f).OfType(Of RadioButton)().Single(Function(r) r.Text.Contains(metin)).Checked = True
+                   DirectCast(f.AcceptButton, Button).PerformClick()
+               End Sub
+    End Function
+
     Public Function Kontroller(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(Kontroller(k)))
     End Function

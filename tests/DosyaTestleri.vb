@@ -1,0 +1,54 @@
+<Collection("UI")>
+Public Class DosyaTestleri
+    ''' <summary>Two lines, a circle and a closed polyline around (1000..1100, 2000..2080).</summary>
+    Friend Shared Function OrnekDXF(birim As Double) As String
+        Dim yol = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
+        Dim kodlar As New List(Of String) From {"0", "SECTION", "2", "ENTITIES"}
+        kodlar.AddRange({"0", "LINE", "8", "0", "10", "1000", "20", "2000", "11", "1100", "21", "2000"})
+        kodlar.AddRange({"0", "LINE", "8", "0", "10", "1000", "20", "2080", "11", "1100", "21", "2080"})
+        kodlar.AddRange({"0", "CIRCLE", "8", "0", "10", "1050", "20", "2040", "40", "10.0"})
+        kodlar.AddRange({"0", "LWPOLYLINE", "8", "0", "90", "4", "10", "1000", "20", "2000", "10", "1100", "20", "2000",
+                         "10", "1100", "20", "2080", "10", "1000", "20", "2080"})
+        kodlar.AddRange({"0", "ENDSEC", "0", "EOF"})
+        File.WriteAllLines(yol, kodlar.Select(Function(k) If(Double.TryParse(k, Nothing) AndAlso k.Length > 2, (CDbl(k) / birim).ToString(Globalization.CultureInfo.InvariantCulture), k)))
+        Return yol
+    End Function
+
+    <Fact>
+    Public Sub DXF_ice_alinir_sigdirilir_projeyle_kaydedilir_acilir_ve_raporda_cizilir()
+        Dim dxf = OrnekDXF(0.01)
+        Dim proje = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".hproje")
+        Dim rapordaki As Object = Nothing
+        Calistir(Sub()
+                     Using f = AnaForm.Ac()
+                         f.btnDXFYukle.PerformClick()
+                         Assert.Equal({1000.0, 2000.0, 1100.0, 2080.0}, {"dxfMinX", "dxfMinY", "dxfMaxX", "dxfMaxY"}.Select(Function(a) CDbl(Alan(f, a))))
+                         Dim olcek = Math.Min(f.Panel_Vaziyet.Width * 0.8 / 100, f.Panel_Vaziyet.Height * 0.8 / 80)
+                         Assert.Equal(olcek, CDbl(Alan(f, "scaleFactor")), 6)
+                         Assert.Equal(-1050.0, CDbl(Alan(f, "offsetX")), 3)
+                         Assert.Equal(5, CType(Alan(f, "snapPoints"), List(Of PointF)).Distinct().Count())
+                         f.KaydetToolStripMenuItem.PerformClick()
+                         Bekle(Function() File.Exists(proje) AndAlso UI.Diyaloglar.Count = 4)
+                     End Using
+                     Using f = AnaForm.Ac()
+                         f.AcToolStripMenuItem1.PerformClick()
+                         Dim veri = CType(Alan(f, "dxfData"), DXFData)
+                         Assert.Equal(2, veri.Lines.Count)
+                         Assert.Equal(10.0, veri.Circles.Single().Radius, 6)
+                         Assert.Equal(4, veri.Polylines.Single().Points.Count)
+                         Assert.Equal(4, CType(Alan(f, "entities"), ICollection).Count)
+                         Assert.Equal(1100.0, veri.MaxX)
+                         f.txtOlcek.Text = "1"
+                         f.btnArsaNoktaEkle.PerformClick()
+                         NoktalarEkle(f, New PointF(1000, 2000))
+                         Cagir(f, "btnRapor_Click", f.btnRapor, EventArgs.Empty)
+                         Assert.Same(veri, rapordaki)
+                     End Using
+                 End Sub, Yaz(dxf), Sec("Santimetre"), Dugme(DialogResult.OK), Yaz(proje), Dugme(DialogResult.OK),
+                          Yaz(proje), Dugme(DialogResult.OK), Yaz("100", "100"),
+                          Sub(r)
+                              rapordaki = Alan(r, "dxfData")
+                              r.Close()
+                          End Sub)
+    End Sub
+End Class
