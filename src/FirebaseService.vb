@@ -8,7 +8,8 @@ Imports System.Threading.Tasks
 ''' camelCase.
 ''' </summary>
 Public Class FirebaseService
-    Private ReadOnly baseUrl As String = "https://your-project-id-default-rtdb.firebaseio.com/"
+    ' The setting HAFRIYAT_FIREBASE_URL (an environment variable) points it elsewhere.
+    Private ReadOnly baseUrl As String = If(Environment.GetEnvironmentVariable("HAFRIYAT_FIREBASE_URL"), "https://your-project-id-default-rtdb.firebaseio.com/")
     Private ReadOnly jsonOptions As New JsonSerializerOptions With {.PropertyNamingPolicy = JsonNamingPolicy.CamelCase, .WriteIndented = False}
 
     ''' <summary>

@@ -33,8 +33,9 @@ Partial Public Class Form1
         Try
             ' Only the text before the first space is sent, so "1.4.2 beta" becomes "1.4.2".
             Dim mevcutVersiyon = Application.ProductVersion.Split(" "c)(0).Trim()
-            Dim url = "https://updates.example/Yazilim/HafriyatHesap/HafriyatHesapguncellik.php?versiyon=" &
-                  Uri.EscapeDataString(mevcutVersiyon)
+            ' The setting HAFRIYAT_GUNCELLEME_URL (an environment variable) points it elsewhere.
+            Dim url = If(Environment.GetEnvironmentVariable("HAFRIYAT_GUNCELLEME_URL"), "https://updates.example/Yazilim/HafriyatHesap/HafriyatHesapguncellik.php") &
+                  "?versiyon=" & Uri.EscapeDataString(mevcutVersiyon)
 
             Dim json As String
             Using http As New HttpClient()

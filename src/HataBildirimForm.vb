@@ -5,7 +5,8 @@ Imports Newtonsoft.Json
 Public Class HataBildirimForm
 
     ' Sabitler ve Yapılandırma
-    Private Const PhpUrl As String = "https://www.destek-ornek.example/destek/hatabildirimihafriyathesap.php"
+    ' The setting HAFRIYAT_HATA_URL (an environment variable) points it elsewhere.
+    Private Shared ReadOnly PhpUrl As String = If(Environment.GetEnvironmentVariable("HAFRIYAT_HATA_URL"), "https://www.destek-ornek.example/destek/hatabildirimihafriyathesap.php")
     ''' <summary>
     ''' Shared by every instance of the form. A request that runs past 30 seconds is cancelled, and
     ''' the outer Catch reports that as a connection error.

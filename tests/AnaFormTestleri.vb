@@ -1,7 +1,7 @@
 <Collection("UI")>
 Public Class AnaFormTestleri
     ''' <summary>Plot 0..40 square and block "A Blok" 10..30 square, olcek 1, plot 101/100, block TZK 100, TAK 98.</summary>
-    Private Shared Sub ArsaVeBlok(f As Form1)
+    Friend Shared Sub ArsaVeBlok(f As Form1)
         f.txtOlcek.Text = "1"
         f.btnArsaNoktaEkle.PerformClick()
         NoktalarEkle(f, Kare(0, 0, 40))
@@ -10,7 +10,7 @@ Public Class AnaFormTestleri
         Tikla(f, MouseButtons.Left, 20, 20)
     End Sub
 
-    Private Shared Function ArsaVeBlokYanitlari() As Action(Of Form)()
+    Friend Shared Function ArsaVeBlokYanitlari() As Action(Of Form)()
         Return Kotlar(4, "101", "100").Concat(Kotlar(4, "100", "100")).Concat({Yaz("98"), Dugme(DialogResult.OK)}).ToArray()
     End Function
 

@@ -28,7 +28,7 @@ Public Class DosyaTestleri
                          Assert.Equal(-1050.0, CDbl(Alan(f, "offsetX")), 3)
                          Assert.Equal(5, CType(Alan(f, "snapPoints"), List(Of PointF)).Distinct().Count())
                          f.KaydetToolStripMenuItem.PerformClick()
-                         Bekle(Function() File.Exists(proje) AndAlso UI.Diyaloglar.Count = 4)
+                         Bekle(Function() UI.Diyaloglar.Count = 5)
                      End Using
                      Using f = AnaForm.Ac()
                          f.AcToolStripMenuItem1.PerformClick()
@@ -50,5 +50,40 @@ Public Class DosyaTestleri
                               rapordaki = Alan(r, "dxfData")
                               r.Close()
                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Kaydet_ozeti_sunucuya_gonderir_ac_projeyi_geri_getirir()
+        Dim proje = Path.Combine(Path.GetTempPath(), "Ada.12." & Guid.NewGuid().ToString("N").Substring(0, 6) & ".hproje")
+        Calistir(Sub()
+                     Dim pb = Global.HafriyatHesap.My.MyProject.Forms.ProjeBilgileri
+                     Using f = AnaForm.Ac()
+                         AnaFormTestleri.ArsaVeBlok(f)
+                         pb.cmbIl.SelectedItem = "Ankara"
+                         pb.cmbIlce.SelectedItem = "Çankaya"
+                         pb.txtMahalle.Text = "Kızılay"
+                         Cagir(f, "Form1_KeyDown", f, New KeyEventArgs(Keys.Control Or Keys.S))
+                         Bekle(Function() UI.Diyaloglar.Count = 12)
+                     End Using
+                     pb.cmbIl.SelectedIndex = -1
+                     pb.txtMahalle.Text = ""
+                     Using f = AnaForm.Ac()
+                         Cagir(f, "Form1_KeyDown", f, New KeyEventArgs(Keys.Control Or Keys.O))
+                         Assert.Equal(8, CType(Alan(f, "noktaBilgileri"), List(Of NoktaBilgisi)).Count)
+                         Assert.Equal(4, CType(Alan(f, "binaBloklari"), SortedDictionary(Of String, List(Of PointF)))("A Blok").Count)
+                         Assert.Equal(98.0, CType(Alan(f, "blokTemelAltKotlari"), Dictionary(Of String, Double))("A Blok"))
+                         Assert.Equal($"{2000.0:F2} m³", f.TxtKaziMiktari.Text)
+                     End Using
+                     Assert.Equal("Ankara", pb.cmbIl.SelectedItem)
+                     Assert.Equal("Çankaya", pb.cmbIlce.SelectedItem)
+                     Assert.Equal("Kızılay", pb.txtMahalle.Text)
+                 End Sub, AnaFormTestleri.ArsaVeBlokYanitlari().Concat({Yaz(proje), Dugme(DialogResult.OK), Yaz(proje), Dugme(DialogResult.OK)}).ToArray())
+        Assert.Equal("Ankara", RegistryHelper.Oku("SonIl"))
+        Dim ad = Path.GetFileNameWithoutExtension(proje)
+        Dim yol = $"{UserIdentityHelper.GetFirebaseUserId()}/projeler/{ad.Replace(" ", "_").Replace(".", "_")}.json"
+        Dim ozet = Newtonsoft.Json.Linq.JObject.Parse(New Net.WebClient() With {.Encoding = Text.Encoding.UTF8}.DownloadString(UI.Sunucu.Adres & "firebase/" & yol))
+        Assert.Equal(ad, CStr(ozet("projeAdi")))
+        Assert.Equal(4, CInt(ozet("arsaNoktaCount")))
+        Assert.Equal("Çankaya", CStr(ozet("projeBilgileri")("ilce")))
     End Sub
 End Class

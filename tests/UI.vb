@@ -10,11 +10,15 @@ Public Module UI
     Private ReadOnly isler As New System.Collections.Concurrent.BlockingCollection(Of Action)
     Private ReadOnly yanitlar As New Queue(Of Action(Of Form))
     Private sonYanitlanan As Form
-    Private sonYanitZamani As DateTime
+    ''' <summary>The stand-in servers, on a free local port, with 9999.0 as the newest version.</summary>
+    Public ReadOnly Sunucu As HafriyatSunucu.Sunucu = SunucuBaslat("9999.0")
     ''' <summary>Title and text of every dialog that opened during the current test.</summary>
     Public ReadOnly Diyaloglar As New List(Of String)
 
     Sub New()
+        Environment.SetEnvironmentVariable("HAFRIYAT_FIREBASE_URL", Sunucu.Adres & "firebase/")
+        Environment.SetEnvironmentVariable("HAFRIYAT_HATA_URL", Sunucu.Adres & "hata")
+        Environment.SetEnvironmentVariable("HAFRIYAT_GUNCELLEME_URL", Sunucu.Adres & "guncelleme")
         Dim t As New Thread(Sub()
                                 Dim zamanlayici As New System.Windows.Forms.Timer With {.Interval = 50}
                                 AddHandler zamanlayici.Tick, AddressOf Yanitla
@@ -27,6 +31,16 @@ Public Module UI
         t.IsBackground = True
         t.Start()
     End Sub
+
+    Public Function SunucuBaslat(enYeniSurum As String) As HafriyatSunucu.Sunucu
+        Dim bos As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        bos.Start()
+        Dim port = CType(bos.LocalEndpoint, Net.IPEndPoint).Port
+        bos.Stop()
+        Dim s As New HafriyatSunucu.Sunucu(port, enYeniSurum)
+        s.Baslat()
+        Return s
+    End Function
 
     ''' <summary>
     ''' Runs the body on the UI thread, answering the dialogs it opens with the given answers. A
@@ -52,7 +66,7 @@ Public Module UI
                       End Sub)
             bitti.Wait()
         End Using
-        If hata IsNot Nothing Then ExceptionDispatchInfo.Capture(hata).Throw()
+        If hata IsNot Nothing Then Throw New Exception(hata.Message & vbLf & "Diyaloglar: " & String.Join(" | ", Diyaloglar), hata)
         Assert.True(yanitlar.Count = 0, "Beklenen diyalog açılmadı: " & String.Join(" | ", Diyaloglar))
     End Sub
 
@@ -69,16 +83,18 @@ Public Module UI
     Private Sub Yanitla(sender As Object, e As EventArgs)
         Dim acik = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
         If acik Is Nothing Then Return
-        ' A dialog that stays open after its answer (a refused value) is answered again later.
-        If acik Is sonYanitlanan AndAlso (DateTime.Now - sonYanitZamani).TotalMilliseconds < 300 Then Return
+        ' A dialog is not answered twice in a row; one that stays open after its answer (a refused
+        ' value) is answered again after the message that refused it.
+        If acik Is sonYanitlanan Then Return
         sonYanitlanan = acik
-        sonYanitZamani = DateTime.Now
         Dim metin = acik.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
         Diyaloglar.Add(acik.Text & ": " & If(metin Is Nothing, "", CStr(metin.GetValue(acik))))
         If yanitlar.Count = 0 Then
             acik.DialogResult = DialogResult.Cancel
         Else
-            yanitlar.Dequeue()(acik)
+            ' Answered after the tick, so that a dialog the answer opens gets its own tick.
+            Dim yanit = yanitlar.Dequeue()
+            acik.BeginInvoke(Sub() yanit(acik))
         End If
     End Sub
 

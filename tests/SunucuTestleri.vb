@@ -1,0 +1,52 @@
+<Collection("UI")>
+Public Class SunucuTestleri
+    <Fact>
+    Public Sub Hata_bildirimi_bos_aciklamayi_reddeder_doluyu_gonderir()
+        Dim onceki = UI.Sunucu.Raporlar.Count
+        Calistir(Sub()
+                     Using f = AnaForm.Ac()
+                         f.HataBildirToolStripMenuItem1.PerformClick()
+                     End Using
+                 End Sub,
+                 Sub(h) CType(h, HataBildirimForm).btnGonder.PerformClick(),
+                 Dugme(DialogResult.OK),
+                 Sub(h)
+                     CType(h, HataBildirimForm).TxtHataaciklamasi.Text = "  Rapor boş çıkıyor  "
+                     CType(h, HataBildirimForm).btnGonder.PerformClick()
+                 End Sub,
+                 Dugme(DialogResult.OK))
+        Assert.Contains("Lütfen hata açıklamasını", UI.Diyaloglar(1))
+        Assert.StartsWith("Teşekkürler", UI.Diyaloglar(3))
+        Assert.Equal(onceki + 1, UI.Sunucu.Raporlar.Count)
+        Assert.Equal("Rapor boş çıkıyor", CStr(UI.Sunucu.Raporlar.Last()("aciklama")))
+    End Sub
+
+    Private Shared Sub GuncellemeDene(enYeniSurum As String, cevap As DialogResult, ByRef durum As String)
+        Dim sunucu = SunucuBaslat(enYeniSurum)
+        Dim sonuc = ""
+        Environment.SetEnvironmentVariable("HAFRIYAT_GUNCELLEME_URL", sunucu.Adres & "guncelleme")
+        Try
+            Calistir(Sub()
+                         Using f = AnaForm.Ac()
+                             f.GuncellemeKontrolüYapToolStripMenuItem.PerformClick()
+                             Bekle(Function() f.GuncellemeKontrolüYapToolStripMenuItem.Enabled)
+                             sonuc = f.Hangiislemde.Text
+                         End Using
+                     End Sub, Dugme(cevap))
+        Finally
+            Environment.SetEnvironmentVariable("HAFRIYAT_GUNCELLEME_URL", UI.Sunucu.Adres & "guncelleme")
+        End Try
+        durum = sonuc
+    End Sub
+
+    <Fact>
+    Public Sub Guncelleme_kontrolu_yeni_surumu_ve_guncelligi_bildirir()
+        Dim durum = ""
+        GuncellemeDene("9999.0", DialogResult.No, durum)
+        Assert.Contains("YENİ SÜRÜM MEVCUT", UI.Diyaloglar.Single())
+        Assert.Contains("v9999.0", durum)
+        GuncellemeDene(Application.ProductVersion.Split(" "c, "+"c)(0), DialogResult.OK, durum)
+        Assert.Contains("Yazılımınız güncel", UI.Diyaloglar.Single())
+        Assert.Contains("Güncel", durum)
+    End Sub
+End Class
