@@ -49,4 +49,29 @@ Public Class SunucuTestleri
         Assert.Contains("Yazılımınız güncel", UI.Diyaloglar.Single())
         Assert.Contains("Güncel", durum)
     End Sub
+
+    <Fact>
+    Public Sub Acilista_guncelleme_ayari_kayda_yazilir_ve_acilista_denetler()
+        Dim ayar = "", menu = "", durum = ""
+        Try
+            Calistir(Sub()
+                         Using f = AnaForm.Ac()
+                             f.AcilistaGuncellemeAyarToolStripMenuItem.PerformClick()
+                             ayar = RegistryHelper.Oku("GuncellemeKontrolu")
+                             menu = f.AcilistaGuncellemeAyarToolStripMenuItem.Text
+                         End Using
+                         Using g As New Form1()
+                             g.Show()
+                             Bekle(Function() g.Hangiislemde.Text.StartsWith("Güncelleme:"))
+                             durum = g.Hangiislemde.Text
+                         End Using
+                     End Sub, Dugme(DialogResult.OK), Dugme(DialogResult.No))
+        Finally
+            RegistryHelper.Kaydet("GuncellemeKontrolu", "YAPMA")
+        End Try
+        Assert.Equal("YAP", ayar)
+        Assert.EndsWith("AÇIK", menu)
+        Assert.Contains("YENİ SÜRÜM MEVCUT", UI.Diyaloglar(1))
+        Assert.Contains("v9999.0", durum)
+    End Sub
 End Class
