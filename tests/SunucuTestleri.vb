@@ -74,4 +74,34 @@ Public Class SunucuTestleri
         Assert.Contains("YENİ SÜRÜM MEVCUT", UI.Diyaloglar(1))
         Assert.Contains("v9999.0", durum)
     End Sub
+
+    <Fact>
+    Public Sub Web_baglantilari_cmd_start_ile_acilir()
+        Dim klasor = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim kayit = Path.Combine(klasor, "acilan.txt")
+        ' A recording xdg-open, to which the stand-in cmd of stubs/ hands the URL.
+        File.WriteAllText(Path.Combine(klasor, "xdg-open"), $"#!/bin/sh{vbLf}echo ""$1"" >> '{kayit}'{vbLf}")
+        Process.Start("chmod", $"+x {klasor}/xdg-open").WaitForExit()
+        Dim stubs = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs"))
+        Dim eskiPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", $"{klasor}:{stubs}:{eskiPath}")
+        Try
+            Calistir(Sub()
+                         Using f = AnaForm.Ac()
+                             Cagir(f, "wwwzalvovia_LinkClicked", f.wwwzalvovia, New LinkLabelLinkClickedEventArgs(f.wwwzalvovia.Links(0)))
+                             Cagir(f, "wwwwelvevel_LinkClicked", f.wwwwelvevel, New LinkLabelLinkClickedEventArgs(f.wwwwelvevel.Links(0)))
+                             f.WwwzalvovianetToolStripMenuItem1.PerformClick()
+                             f.WwwwelvevelcomToolStripMenuItem.PerformClick()
+                         End Using
+                     End Sub)
+            Dim son = DateTime.Now.AddSeconds(10)
+            While (Not File.Exists(kayit) OrElse File.ReadAllLines(kayit).Length < 4) AndAlso DateTime.Now < son
+                Threading.Thread.Sleep(100)
+            End While
+        Finally
+            Environment.SetEnvironmentVariable("PATH", eskiPath)
+        End Try
+        Assert.Equal({"https://www.constructionfirm.example", "https://www.insaat.example", "https://www.softwarevendor.example", "https://www.yazilim.example"},
+                     File.ReadAllLines(kayit).OrderBy(Function(u) u))
+    End Sub
 End Class
