@@ -392,11 +392,6 @@ Public Class RaporForm
         Dim cizimAlani As New Rectangle(x, y, genislik, yukseklik)
         g.DrawRectangle(Pens.Black, cizimAlani)
 
-        If dxfData IsNot Nothing Then
-            ' DXF çizim alanını merkeze alacak şekilde ayarla
-            DrawDXFData(g, x, y, genislik, yukseklik)
-        End If
-
         ' Arsa ve blokları göster
         DrawArsaVeBloklar(g, x, y, genislik, yukseklik)
 

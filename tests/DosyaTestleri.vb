@@ -18,7 +18,7 @@ Public Class DosyaTestleri
     Public Sub DXF_ice_alinir_sigdirilir_projeyle_kaydedilir_acilir_ve_raporda_cizilir()
         Dim dxf = OrnekDXF(0.01)
         Dim proje = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".hproje")
-        Dim rapordaki As Object = Nothing
+        Dim rapordaki As Object = Nothing, gri = -1
         Calistir(Sub()
                      Using f = AnaForm.Ac()
                          f.btnDXFYukle.PerformClick()
@@ -48,8 +48,15 @@ Public Class DosyaTestleri
                           Yaz(proje), Dugme(DialogResult.OK), Yaz("100", "100"),
                           Sub(r)
                               rapordaki = Alan(r, "dxfData")
+                              ' The plan draws the drawing once, in the points' own transform, never in DrawDXFData's gray
+                              ' (looked for below the title, whose smoothed letters hold some gray).
+                              Using b As New Bitmap(600, 400), g = Graphics.FromImage(b)
+                                  Cagir(r, "DrawGelismisCizim", g, 0, 0, 600, 400)
+                                  gri = Enumerable.Range(600 * 30, 600 * 370).Count(Function(i) b.GetPixel(i Mod 600, i \ 600).ToArgb() = Color.Gray.ToArgb())
+                              End Using
                               r.Close()
                           End Sub)
+        Assert.Equal(0, gri)
     End Sub
 
     <Fact>
