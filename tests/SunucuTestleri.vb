@@ -44,9 +44,10 @@ Public Class SunucuTestleri
         Dim durum = ""
         GuncellemeDene("9999.0", DialogResult.No, durum)
         Assert.Contains("YENİ SÜRÜM MEVCUT", UI.Diyaloglar.Single())
+        Assert.Contains("Sizin sürümünüz : v1.0.0  ← eski", UI.Diyaloglar.Single())
         Assert.Contains("v9999.0", durum)
-        GuncellemeDene(Application.ProductVersion.Split(" "c, "+"c)(0), DialogResult.OK, durum)
-        Assert.Contains("Yazılımınız güncel", UI.Diyaloglar.Single())
+        GuncellemeDene("1.0.0", DialogResult.OK, durum)
+        Assert.EndsWith("Mevcut sürüm : v1.0.0", UI.Diyaloglar.Single())
         Assert.Contains("Güncel", durum)
     End Sub
 

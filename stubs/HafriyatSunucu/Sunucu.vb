@@ -104,7 +104,7 @@ Public Class Sunucu
             Return New JObject From {{"hata", True}, {"mesaj", "versiyon parametresi eksik"}}
         End If
         Return New JObject From {
-            {"guncel", Version.Parse(versiyon.Split("+"c, "-"c)(0)) >= enYeniSurum},
+            {"guncel", Version.Parse(versiyon.Split("-"c)(0)) >= enYeniSurum},
             {"versiyon", enYeniSurum.ToString()},
             {"link", Adres & "indir/HafriyatHesap-" & enYeniSurum.ToString() & ".zip"},
             {"mesaj", $"HafriyatHesap v{enYeniSurum} yayında."},
