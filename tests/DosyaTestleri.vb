@@ -48,8 +48,8 @@ Public Class DosyaTestleri
                           Yaz(proje), Dugme(DialogResult.OK), Yaz("100", "100"),
                           Sub(r)
                               rapordaki = Alan(r, "dxfData")
-                              ' The plan draws the drawing once, in the points' own transform, never in DrawDXFData's gray
-                              ' (looked for below the title, whose smoothed letters hold some gray).
+                              ' The plan draws the drawing once, in the points' own transform, never as a second copy fitted
+                              ' on its own in a gray pen (looked for below the title, whose smoothed letters hold some gray).
                               Using b As New Bitmap(600, 400), g = Graphics.FromImage(b)
                                   Cagir(r, "DrawGelismisCizim", g, 0, 0, 600, 400)
                                   gri = Enumerable.Range(600 * 30, 600 * 370).Count(Function(i) b.GetPixel(i Mod 600, i \ 600).ToArgb() = Color.Gray.ToArgb())
