@@ -62,7 +62,7 @@ Public Class RaporForm
         HesaplamalariYap()
 
         ' Print dokümanını ayarla
-        SetupPrintDocument()
+        SetupPrintDocument(PrintDocument)
 
         ' Events bağlantıları
         AddHandler btnTamam.Click, AddressOf btnTamam_Click
@@ -784,7 +784,7 @@ Public Class RaporForm
                 AddHandler fullDocument.PrintPage, AddressOf PrintDocument_PrintPage
 
                 ' Doküman ayarları
-                SetupPrintDocument()
+                SetupPrintDocument(fullDocument)
 
                 Using dialog As New PrintDialog()
                     dialog.Document = fullDocument
@@ -865,18 +865,18 @@ Public Class RaporForm
                                              End Sub
     End Sub
 
-    Private Sub SetupPrintDocument()
+    Private Sub SetupPrintDocument(belge As PrintDocument)
         ' Yazdırma ayarlarını yap
-        If PrintDocument IsNot Nothing Then
+        If belge IsNot Nothing Then
             ' Yatay sayfa düzeni
-            PrintDocument.DefaultPageSettings.Landscape = True
+            belge.DefaultPageSettings.Landscape = True
             ' Margins are in hundredths of an inch, so 50 gives half an inch on each side.
-            PrintDocument.DefaultPageSettings.Margins = New Margins(50, 50, 50, 50)
-            PrintDocument.DocumentName = "Kazı/Dolgu Raporu"
+            belge.DefaultPageSettings.Margins = New Margins(50, 50, 50, 50)
+            belge.DocumentName = "Kazı/Dolgu Raporu"
 
             ' Sayfa ayarı diyaloğu
             Using dlg As New PageSetupDialog()
-                dlg.Document = PrintDocument
+                dlg.Document = belge
             End Using
         End If
     End Sub

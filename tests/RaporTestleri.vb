@@ -27,5 +27,8 @@ Public Class RaporTestleri
         Threading.Thread.Sleep(500)
         Dim icerik = Text.Encoding.ASCII.GetString(File.ReadAllBytes(pdf.FullName))
         Assert.Equal(4, Text.RegularExpressions.Regex.Matches(icerik, "/Type\s*/Page[^s]").Count)
+        ' The printed document itself is set up landscape, as the report is laid out.
+        Dim sayfalar = Text.RegularExpressions.Regex.Matches(icerik, "/MediaBox\s*\[\s*0 0 (\d+) (\d+)").Cast(Of Text.RegularExpressions.Match)()
+        Assert.Equal(4, sayfalar.Count(Function(m) CInt(m.Groups(1).Value) > CInt(m.Groups(2).Value)))
     End Sub
 End Class
