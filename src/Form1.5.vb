@@ -17,6 +17,12 @@ Partial Public Class Form1
 
         Select Case groupCode
             Case "0"
+                ' The VERTEX records of a classic POLYLINE add their points to it. Its SEQEND
+                ' drops the point of its header, which is not a vertex, and then stores it.
+                If inEntity AndAlso currentEntity IsNot Nothing AndAlso currentEntity.Type = EntityType.POLYLINE Then
+                    If value = "VERTEX" Then Return
+                    If value = "SEQEND" AndAlso currentEntity.Points.Count > 0 Then currentEntity.Points.RemoveAt(0)
+                End If
                 ' An entity is only stored when the next group code 0 record arrives. The last
                 ' entity in a section is therefore committed by the SECTION, ENDSEC or EOF marker
                 ' that follows it.
@@ -135,7 +141,7 @@ Partial Public Class Form1
                 End If
 
             Case "40"
-                If inEntity AndAlso currentEntity IsNot Nothing AndAlso currentEntity.Type = EntityType.CIRCLE Then
+                If inEntity AndAlso currentEntity IsNot Nothing AndAlso (currentEntity.Type = EntityType.CIRCLE OrElse currentEntity.Type = EntityType.ARC) Then
                     Dim radius As Double
                     If Double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, radius) Then
                         currentEntity.Radius = radius * cevrimKatsayisi

@@ -222,7 +222,7 @@ Public Class AnaFormTestleri
                          f.btnTemizle.PerformClick()
                          Assert.Empty(CType(Alan(f, "noktaBilgileri"), List(Of NoktaBilgisi)))
                          Assert.Empty(CType(Alan(f, "arsaNoktalari"), List(Of PointF)))
-                         Assert.Equal(4, CType(Alan(f, "entities"), ICollection).Count)
+                         Assert.Equal(6, CType(Alan(f, "entities"), ICollection).Count)
                          f.btnArsaNoktaEkle.PerformClick()
                          NoktalarEkle(f, New PointF(1000, 2000))
                          Cagir(f, "Form1_KeyDown", f, New KeyEventArgs(Keys.Control Or Keys.N))

@@ -1,6 +1,6 @@
 <Collection("UI")>
 Public Class DosyaTestleri
-    ''' <summary>Two lines, a circle and a closed polyline around (1000..1100, 2000..2080).</summary>
+    ''' <summary>Two lines, a circle, an arc, a closed polyline and a classic one of three VERTEX records around (1000..1100, 2000..2080).</summary>
     Friend Shared Function OrnekDXF(birim As Double) As String
         Dim yol = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
         Dim kodlar As New List(Of String) From {"0", "SECTION", "2", "ENTITIES"}
@@ -9,6 +9,9 @@ Public Class DosyaTestleri
         kodlar.AddRange({"0", "CIRCLE", "8", "0", "10", "1050", "20", "2040", "40", "10.0"})
         kodlar.AddRange({"0", "LWPOLYLINE", "8", "0", "90", "4", "10", "1000", "20", "2000", "10", "1100", "20", "2000",
                          "10", "1100", "20", "2080", "10", "1000", "20", "2080"})
+        kodlar.AddRange({"0", "ARC", "8", "0", "10", "1050", "20", "2040", "40", "20.0", "50", "0", "51", "90"})
+        kodlar.AddRange({"0", "POLYLINE", "8", "0", "66", "1", "10", "0.0", "20", "0.0", "0", "VERTEX", "8", "0", "10", "1000", "20", "2000",
+                         "0", "VERTEX", "8", "0", "10", "1100", "20", "2000", "0", "VERTEX", "8", "0", "10", "1100", "20", "2080", "0", "SEQEND"})
         kodlar.AddRange({"0", "ENDSEC", "0", "EOF"})
         File.WriteAllLines(yol, kodlar.Select(Function(k) If(Double.TryParse(k, Nothing) AndAlso k.Length > 2, (CDbl(k) / birim).ToString(Globalization.CultureInfo.InvariantCulture), k)))
         Return yol
@@ -27,6 +30,7 @@ Public Class DosyaTestleri
                          Assert.Equal(olcek, CDbl(Alan(f, "scaleFactor")), 6)
                          Assert.Equal(-1050.0, CDbl(Alan(f, "offsetX")), 3)
                          Assert.Equal(5, CType(Alan(f, "snapPoints"), List(Of PointF)).Distinct().Count())
+                         Assert.Equal(20.0, CType(Alan(f, "entities"), List(Of DXEntity)).Single(Function(e) e.Type = EntityType.ARC).Radius, 6)
                          f.KaydetToolStripMenuItem.PerformClick()
                          Bekle(Function() UI.Diyaloglar.Count = 5)
                      End Using
@@ -35,8 +39,8 @@ Public Class DosyaTestleri
                          Dim veri = CType(Alan(f, "dxfData"), DXFData)
                          Assert.Equal(2, veri.Lines.Count)
                          Assert.Equal(10.0, veri.Circles.Single().Radius, 6)
-                         Assert.Equal(4, veri.Polylines.Single().Points.Count)
-                         Assert.Equal(4, CType(Alan(f, "entities"), ICollection).Count)
+                         Assert.Equal({4, 3}, veri.Polylines.Select(Function(p) p.Points.Count))
+                         Assert.Equal(5, CType(Alan(f, "entities"), ICollection).Count)
                          Assert.Equal(1100.0, veri.MaxX)
                          f.txtOlcek.Text = "1"
                          f.btnArsaNoktaEkle.PerformClick()
