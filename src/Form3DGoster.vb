@@ -342,10 +342,10 @@ Public Class Form3DGoster
     End Sub
 
     ''' <summary>
-    ''' Takes a point that is already in screen pixels, with centerX/centerY included, so both
-    ''' rotations turn about the client area's top-left origin rather than its centre. Example at
-    ''' pitch 45°, yaw 0, scale 2, zoom 1: point (500, 300) with z = 100 gives zScaled 20 and
-    ''' returns about (500, 198).
+    ''' Takes a point that is already in screen pixels, with centerX/centerY included, and turns
+    ''' both rotations about the client area's centre. Example in a 1200×800 client at pitch 45°,
+    ''' yaw 0, scale 2, zoom 1: point (500, 300) with z = 100 gives zScaled 20 and returns about
+    ''' (500, 315).
     ''' </summary>
     Private Function Apply3DTransformation(point As PointF, z As Double) As PointF
         ' 3D transformasyon uygula - Daha iyi derinlik efekti için düzenlendi
@@ -359,15 +359,18 @@ Public Class Form3DGoster
         Dim cosY As Single = CSng(Math.Cos(rotationY * Math.PI / 180))
         Dim sinY As Single = CSng(Math.Sin(rotationY * Math.PI / 180))
 
+        Dim merkezX As Single = Me.ClientSize.Width / 2
+        Dim merkezY As Single = Me.ClientSize.Height / 2
+
         ' İlk olarak X ekseni etrafında döndür (pitch)
-        Dim x1 As Single = point.Y * cosX - zScaled * sinX
-        Dim y1 As Single = point.Y * sinX + zScaled * cosX
+        Dim x1 As Single = (point.Y - merkezY) * cosX - zScaled * sinX
+        Dim y1 As Single = (point.Y - merkezY) * sinX + zScaled * cosX
 
         ' Sonra Y ekseni etrafında döndür (yaw)
-        Dim x2 As Single = point.X * cosY + y1 * sinY
+        Dim x2 As Single = (point.X - merkezX) * cosY + y1 * sinY
         Dim y2 As Single = x1
 
-        Return New PointF(x2, y2)
+        Return New PointF(merkezX + x2, merkezY + y2)
     End Function
 
     Private Function CalculateCenter(points As List(Of PointF)) As PointF

@@ -297,8 +297,14 @@ Public Class AnaFormTestleri
                          Cagir(d, "Form3DGoster_KeyDown", d, New KeyEventArgs(Keys.R))
                          oku("rotationY")
                          oku("zoom")
+                         ' Turned half round, the model turns about the window's centre and stays in it.
+                         Cagir(d, "Form3DGoster_MouseDown", d, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                         Cagir(d, "Form3DGoster_MouseMove", d, New MouseEventArgs(MouseButtons.Left, 0, 225, 0, 0))
+                         Dim merkez As New PointF(d.ClientSize.Width / 2.0F, d.ClientSize.Height / 2.0F)
+                         Dim donmus = CType(Cagir(d, "Apply3DTransformation", merkez, 0.0), PointF)
+                         sonuc.AddRange({donmus.X - merkez.X, donmus.Y - merkez.Y})
                          Cagir(d, "Form3DGoster_KeyDown", d, New KeyEventArgs(Keys.Escape))
                      End Sub}).ToArray())
-        Assert.Equal({8.0F, 40.0F, 1.1F, 0.0F, 1.0F}, sonuc.Select(Function(v) CSng(Math.Round(v, 3))))
+        Assert.Equal({8.0F, 40.0F, 1.1F, 0.0F, 1.0F, 0.0F, 0.0F}, sonuc.Select(Function(v) CSng(Math.Round(v, 3))))
     End Sub
 End Class
