@@ -32,8 +32,8 @@ Public Class DXFKoordinatCevirici
 
         ' Pixel koordinatına çevir
         Dim ekranX As Single = CSng((gercekX - dxfMinX) * oran)
-        ' Y is not inverted, so a larger real Y gives a larger panel Y.
-        Dim ekranY As Single = CSng((gercekY - dxfMinY) * oran)
+        ' The panel's Y grows downward, so Y is inverted: the largest real Y is at the top.
+        Dim ekranY As Single = CSng((dxfMaxY - gercekY) * oran)
 
         ' Kenar boşluğu ekle
         ekranX += CSng(panelGenislik * 0.05)

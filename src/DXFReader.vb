@@ -11,8 +11,8 @@ Public Class DXFReader
     ''' </summary>
     Public Shared Function DXFArkaPlanYukle(dosyaYolu As String, panel As Panel) As Bitmap
         Try
-            ' A panel with zero width or height makes this throw. The fallback uses the same size,
-            ' so that exception leaves this function.
+            ' A panel with zero width or height makes this throw. The fallback is then at least
+            ' 1 x 1, so it still returns an image.
             Dim bmp As New Bitmap(panel.Width, panel.Height)
             Using g As Graphics = Graphics.FromImage(bmp)
                 g.Clear(Color.White)
@@ -108,10 +108,10 @@ Public Class DXFReader
             ' scale = 2.5 * 0.8 = 2.0. A zero span makes that axis infinite, so the other axis
             ' decides.
             Dim scale As Single = Math.Min(scaleX, scaleY) * 0.8F
-            ' Maps minX and minY to 50 px. CAD Y is not inverted, so larger Y values are drawn
-            ' lower on the panel.
+            ' Maps minX and maxY to 50 px. CAD Y grows upward, so Y is inverted: larger Y values
+            ' are drawn higher on the panel.
             Dim offsetX As Single = 50 - CSng(minX * scale)
-            Dim offsetY As Single = 50 - CSng(minY * scale)
+            Dim offsetY As Single = 50 + CSng(maxY * scale)
 
             ' ÇİZİM 1: 4-6 arası siyah çizgiler
             Using kalem As New Pen(Color.Black, 3)
@@ -122,9 +122,9 @@ Public Class DXFReader
                     Dim line2 = If(i < cizgiler.Count - 1, cizgiler(i + 1), cizgiler(0))
 
                     Dim x1 As Single = offsetX + CSng(line1.Item1 * scale)
-                    Dim y1 As Single = offsetY + CSng(line1.Item2 * scale)
+                    Dim y1 As Single = offsetY - CSng(line1.Item2 * scale)
                     Dim x2 As Single = offsetX + CSng(line1.Item3 * scale)
-                    Dim y2 As Single = offsetY + CSng(line2.Item2 * scale)
+                    Dim y2 As Single = offsetY - CSng(line2.Item2 * scale)
 
                     graphics.DrawLine(kalem, x1, y1, x2, y2)
                     ' Red marks each edge start and blue its end. The green label is the position
@@ -142,10 +142,10 @@ Public Class DXFReader
                 ' The proposed line uses fixed drawing-unit coordinates scaled like the file
                 ' lines. It is drawn after them so it stays on top.
                 Dim x1f As Single = offsetX + CSng(oneriles1_4.Item1 * scale)      ' 49.287411
-                Dim y1f As Single = offsetY + CSng(oneriles1_4.Item2 * scale)      ' 436.993805
+                Dim y1f As Single = offsetY - CSng(oneriles1_4.Item2 * scale)      ' 436.993805
                 Dim x2f As Single = offsetX + CSng(oneriles1_4.Item3 * scale)      ' 49.287411 (AYNI X)
                 ' End Y is the fixed vertical-line Y, not a value taken from the tuple.
-                Dim y2f As Single = offsetY + CSng(dikLineY * scale)               ' GERÇEK Y=436.879181 kullan
+                Dim y2f As Single = offsetY - CSng(dikLineY * scale)               ' GERÇEK Y=436.879181 kullan
 
                 graphics.DrawLine(penKirmzi, x1f, y1f, x2f, y2f)
                 graphics.FillEllipse(Brushes.Yellow, x1f - 3, y1f - 3, 6, 6)  ' Sarı nokta
@@ -160,8 +160,8 @@ Public Class DXFReader
     End Sub
     ''' <summary>
     ''' Returns (X1, Y1, X2) from codes 10, 20 and 11 within the next 20 lines. Scanning stops at
-    ''' code 11, so code 21 is never read. A code that is missing or does not parse under the
-    ''' current culture stays 0.
+    ''' code 11, so code 21 is never read. A code that is missing or does not parse as an invariant
+    ''' number stays 0.
     ''' </summary>
     Private Shared Function LINEKoordinatlariAl(lines As String(), startIndex As Integer) As (Double, Double, Double)
         Dim x1 As Double, y1 As Double, x2 As Double
@@ -171,14 +171,14 @@ Public Class DXFReader
             Dim line As String = lines(i).Trim()
 
             If line = "10" AndAlso i + 1 < lines.Length Then
-                Double.TryParse(lines(i + 1).Trim(), x1)
+                Double.TryParse(lines(i + 1).Trim(), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, x1)
                 ' Skips the value line so it is not read as a group code.
                 i += 1
             ElseIf line = "20" AndAlso i + 1 < lines.Length Then
-                Double.TryParse(lines(i + 1).Trim(), y1)
+                Double.TryParse(lines(i + 1).Trim(), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, y1)
                 i += 1
             ElseIf line = "11" AndAlso i + 1 < lines.Length Then
-                Double.TryParse(lines(i + 1).Trim(), x2)
+                Double.TryParse(lines(i + 1).Trim(), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, x2)
                 i += 1
                 Exit For
             End If
@@ -212,7 +212,7 @@ Public Class DXFReader
                 If satir.StartsWith("10") Or satir = "10" Then
                     If i + 1 < lines.Length Then
                         Dim deger As String = lines(i + 1).Trim()
-                        If Double.TryParse(deger, x1) Then
+                        If Double.TryParse(deger, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, x1) Then
                             detaylar &= String.Format("X1: {0} ('{1}')", x1, deger) & vbCrLf
                             bulunanNokta += 1
                             i += 1
@@ -221,7 +221,7 @@ Public Class DXFReader
                 ElseIf satir.StartsWith("20") Or satir = "20" Then
                     If i + 1 < lines.Length Then
                         Dim deger As String = lines(i + 1).Trim()
-                        If Double.TryParse(deger, y1) Then
+                        If Double.TryParse(deger, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, y1) Then
                             detaylar &= String.Format("Y1: {0} ('{1}')", y1, deger) & vbCrLf
                             bulunanNokta += 1
                             i += 1
@@ -230,7 +230,7 @@ Public Class DXFReader
                 ElseIf satir.StartsWith("11") Or satir = "11" Then
                     If i + 1 < lines.Length Then
                         Dim deger As String = lines(i + 1).Trim()
-                        If Double.TryParse(deger, x2) Then
+                        If Double.TryParse(deger, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, x2) Then
                             detaylar &= String.Format("X2: {0} ('{1}')", x2, deger) & vbCrLf
                             bulunanNokta += 1
                             i += 1
@@ -239,7 +239,7 @@ Public Class DXFReader
                 ElseIf satir.StartsWith("21") Or satir = "21" Then
                     If i + 1 < lines.Length Then
                         Dim deger As String = lines(i + 1).Trim()
-                        If Double.TryParse(deger, y2) Then
+                        If Double.TryParse(deger, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, y2) Then
                             detaylar &= String.Format("Y2: {0} ('{1}')", y2, deger) & vbCrLf
                             bulunanNokta += 1
                             i += 1
@@ -248,7 +248,7 @@ Public Class DXFReader
                 ElseIf satir.StartsWith("30") Or satir = "30" Then
                     If i + 1 < lines.Length Then
                         Dim deger As String = lines(i + 1).Trim()
-                        If Double.TryParse(deger, y2) Then
+                        If Double.TryParse(deger, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, y2) Then
                             detaylar &= String.Format("Z (Y2 olarak): {0} ('{1}')", y2, deger) & vbCrLf
                             bulunanNokta += 1
                             i += 1
@@ -289,15 +289,15 @@ Public Class DXFReader
             If bulunanNokta = 4 Then
                 Using kalem As New Pen(Color.Black, 3)
                     Dim scale As Single = 1.0F
-                    ' Integer division. The CAD origin lands 250 px left of and above the panel
-                    ' centre.
+                    ' Integer division. The CAD origin lands 250 px left of and below the panel
+                    ' centre, and CAD Y, which grows upward, is inverted.
                     Dim offsetX As Single = panel.Width \ 2 - 250
-                    Dim offsetY As Single = panel.Height \ 2 - 250
+                    Dim offsetY As Single = panel.Height \ 2 + 250
 
                     Dim x1Panel As Single = offsetX + CSng(x1 * scale)
-                    Dim y1Panel As Single = offsetY + CSng(y1 * scale)
+                    Dim y1Panel As Single = offsetY - CSng(y1 * scale)
                     Dim x2Panel As Single = offsetX + CSng(x2 * scale)
-                    Dim y2Panel As Single = offsetY + CSng(y2 * scale)
+                    Dim y2Panel As Single = offsetY - CSng(y2 * scale)
 
                     graphics.DrawLine(kalem, x1Panel, y1Panel, x2Panel, y2Panel)
                 End Using
@@ -324,10 +324,11 @@ Public Class DXFReader
     End Sub
 
     ''' <summary>
-    ''' Fallback image: the message on light yellow, at the same size as the panel.
+    ''' Fallback image: the message on light yellow, at the size of the panel, or 1 x 1 where the
+    ''' panel has none.
     ''' </summary>
     Private Shared Function GarantiliArkaPlanOlustur(panel As Panel, mesaj As String) As Bitmap
-        Dim bmp As New Bitmap(panel.Width, panel.Height)
+        Dim bmp As New Bitmap(Math.Max(1, panel.Width), Math.Max(1, panel.Height))
         Using g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.LightYellow)  ' Sarı arkaplan
             Using yaziTipi As New Font("Arial", 14, FontStyle.Bold)
