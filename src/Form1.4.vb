@@ -229,9 +229,6 @@ Partial Public Class Form1
             .NoktaTipi = tip,
             .BlokAdi = If(tip = "Bina", mevcutBinaBlokAdi, "")
         }
-            ' The new record is added before the dialog opens, so it stays in noktaBilgileri with
-            ' levels of 100/100 even if the dialog is cancelled.
-            noktaBilgileri.Add(noktaBilgisi)
         End If
 
         ' Nokta editörü formunu aç
@@ -246,6 +243,8 @@ Partial Public Class Form1
 
                 noktaBilgisi.TabiiZeminKotu = noktaForm.TabiiZeminKotu
                 noktaBilgisi.TesviyeKotu = noktaForm.TesviyeKotu
+                ' A new record is only kept once its levels are given; a cancelled dialog adds none.
+                If Not noktaBilgileri.Contains(noktaBilgisi) Then noktaBilgileri.Add(noktaBilgisi)
 
                 ' Geçmişe kaydet
                 noktaGecmisi.Push((IslemTipi.KOT_GUNCELLEME, tip, nokta, index, noktaBilgisi, Nothing, (oncekiTabiiZeminKotu, oncekiTesviyeKotu)))
@@ -538,7 +537,7 @@ Partial Public Class Form1
             ' Ölçeği al
             Dim olcek As Double = GetOlcek()
 
-            ' Önce tüm bloklar için temel alt kotu girilmiş mi kontrol et
+            ' Önce en az bir blok için temel alt kotu girilmiş mi kontrol et
             If blokTemelAltKotlari.Count = 0 Then
                 MessageBox.Show("Lütfen önce bloklar için temel alt kotu giriniz.", "Uyarı", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return

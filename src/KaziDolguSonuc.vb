@@ -84,6 +84,7 @@ Public Class KaziDolguSonuc
         
         If Not String.IsNullOrWhiteSpace(DebugBilgisi) Then
             sb.AppendLine()
+            sb.AppendLine(DebugBilgisi)
         End If
         
         Return sb.ToString()

@@ -83,18 +83,22 @@ Public Class KotGirisForm
         ' the decimal separator follows the system settings.
         If Me.DialogResult = DialogResult.OK Then
             ' Değerleri kontrol et ve dönüştür
-            If Not Double.TryParse(txtTabiiZemin.Text, TabiiZeminKotu) Then
+            ' The properties change only once both values parse, so a cancel keeps the old ones.
+            Dim tabii, tesviye As Double
+            If Not Double.TryParse(txtTabiiZemin.Text, tabii) Then
                 MessageBox.Show("Geçerli bir tabii zemin kotu giriniz.", "Hata", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' Cancelling the close keeps the dialog open so the user can correct the value.
                 e.Cancel = True
                 Return
             End If
             
-            If Not Double.TryParse(txtTesviye.Text, TesviyeKotu) Then
+            If Not Double.TryParse(txtTesviye.Text, tesviye) Then
                 MessageBox.Show("Geçerli bir tesviye kotu giriniz.", "Hata", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 e.Cancel = True
                 Return
             End If
+            TabiiZeminKotu = tabii
+            TesviyeKotu = tesviye
         Else
         End If
     End Sub
