@@ -42,7 +42,9 @@ Partial Public Class Form1
 
         ' Çizilen arsa/bina çizgilerini çiz
         If arsaNoktalari.Count > 1 Then
-            DrawPolygon(g, arsaNoktalari, centerX, centerY, Pens.Blue, New SolidBrush(Color.FromArgb(30, Color.LightBlue)))
+            Using firca As New SolidBrush(Color.FromArgb(30, Color.LightBlue))
+                DrawPolygon(g, arsaNoktalari, centerX, centerY, Pens.Blue, firca)
+            End Using
             ' Arsa için ölçü çizgilerini çiz
             If arsaNoktalari.Count >= 2 Then
                 DrawOlcuCizgileri(g, arsaNoktalari, centerX, centerY, "Arsa", Color.Blue)
@@ -51,7 +53,9 @@ Partial Public Class Form1
 
         For Each blok In binaBloklari
             If blok.Value.Count > 1 Then
-                DrawPolygon(g, blok.Value, centerX, centerY, Pens.Green, New SolidBrush(Color.FromArgb(30, Color.LightGreen)))
+                Using firca As New SolidBrush(Color.FromArgb(30, Color.LightGreen))
+                    DrawPolygon(g, blok.Value, centerX, centerY, Pens.Green, firca)
+                End Using
                 ' Bina bloğu adını çiz
                 If blok.Value.Count > 2 Then
                     DrawBlokAdi(g, blok.Key, blok.Value, centerX, centerY)
@@ -77,7 +81,9 @@ Partial Public Class Form1
                 g.FillEllipse(Brushes.Blue, screenPoint.X - 4, screenPoint.Y - 4, 8, 8)
             End If
             ' Nokta numarasını da göster
-            g.DrawString((i + 1).ToString(), New Font("Arial", 8, FontStyle.Bold), Brushes.DarkBlue, screenPoint.X + 6, screenPoint.Y - 6)
+            Using numaraFontu As New Font("Arial", 8, FontStyle.Bold)
+                g.DrawString((i + 1).ToString(), numaraFontu, Brushes.DarkBlue, screenPoint.X + 6, screenPoint.Y - 6)
+            End Using
         Next
 
         ' Bina noktalarını çiz
@@ -95,7 +101,9 @@ Partial Public Class Form1
                     g.FillEllipse(Brushes.Green, screenPoint.X - 4, screenPoint.Y - 4, 8, 8)
                 End If
                 ' Nokta numarasını da göster
-                g.DrawString((i + 1).ToString(), New Font("Arial", 8, FontStyle.Bold), Brushes.DarkGreen, screenPoint.X + 6, screenPoint.Y - 6)
+                Using numaraFontu As New Font("Arial", 8, FontStyle.Bold)
+                    g.DrawString((i + 1).ToString(), numaraFontu, Brushes.DarkGreen, screenPoint.X + 6, screenPoint.Y - 6)
+                End Using
             Next
         Next
 
@@ -131,6 +139,8 @@ Partial Public Class Form1
 
         ' Text yaz
         g.DrawString(text, font, brush, x, y)
+        font.Dispose()
+        backBrush.Dispose()
     End Sub
 
     Private Sub DrawOlcuCizgileri(g As Graphics, noktalar As List(Of PointF), centerX As Double, centerY As Double, tip As String, renk As Color)
@@ -174,6 +184,9 @@ Partial Public Class Form1
 
             ' Değeri yaz
             g.DrawString(mesafeText, font, brush, midPoint.X - textSize.Width / 2, midPoint.Y - textSize.Height / 2)
+            pen.Dispose()
+            font.Dispose()
+            brush.Dispose()
         Next
     End Sub
 
@@ -305,7 +318,9 @@ Partial Public Class Form1
         Dim rectWidth As Single = maxWidth
         Dim rectHeight As Single = totalHeight
         g.FillRectangle(rectBrush, rectX, rectY, rectWidth, rectHeight)
-        g.DrawRectangle(New Pen(rectColor, rectPenWidth), rectX, rectY, rectWidth, rectHeight)
+        Using kutuKalemi As New Pen(rectColor, rectPenWidth)
+            g.DrawRectangle(kutuKalemi, rectX, rectY, rectWidth, rectHeight)
+        End Using
 
         ' Metinleri yaz
         Dim currentY As Single = rectY + 5
@@ -324,6 +339,8 @@ Partial Public Class Form1
             End If
             currentY += sizeF.Height + 2
         Next
+        blokAdiFont.Dispose()
+        detayFont.Dispose()
     End Sub
 
     Private Sub DrawAlanBilgileri(g As Graphics, centerX As Double, centerY As Double)
@@ -356,6 +373,7 @@ Partial Public Class Form1
                 yPos += 20
             End If
         Next
+        font.Dispose()
     End Sub
 
     ''' <summary>
@@ -410,6 +428,7 @@ Partial Public Class Form1
                 Dim point = WorldToScreen(New PointF(entity.CenterX, entity.CenterY), centerX, centerY)
                 g.FillRectangle(Brushes.Black, point.X - 1, point.Y - 1, 2, 2)
         End Select
+        pen.Dispose()
     End Sub
 
     Private Sub DrawPolygon(g As Graphics, points As List(Of PointF), centerX As Double, centerY As Double, pen As Pen, brush As Brush)

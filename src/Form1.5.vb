@@ -492,6 +492,9 @@ Partial Public Class Form1
             g.DrawString(line, smallFont, textBrush, startX, startY)
             startY += 16
         Next
+        font.Dispose()
+        smallFont.Dispose()
+        backgroundBrush.Dispose()
     End Sub
     Private Sub KaydetRegistryBilgileri()
         Try

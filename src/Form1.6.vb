@@ -348,6 +348,9 @@ Partial Public Class Form1
             ' 2. ARSA KONTUR HESAPLAMASI
 
             If arsaNoktalari.Count < 3 Then
+                ' Without a plot outline the blocks' excavation alone is shown.
+                TxtKaziMiktari.Text = arsaKazi.ToString("F2") & " m³"
+                TxtDolguMiktari.Text = arsaDolgu.ToString("F2") & " m³"
                 Return
             End If
 
@@ -487,9 +490,10 @@ Partial Public Class Form1
     End Sub
 
     Private Sub HataBildirToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles HataBildirToolStripMenuItem1.Click
-        Dim hataBildirim As New HataBildirimForm()
-        Hangiislemde.Text = "Hata bildirim formu açık."
-        hataBildirim.ShowDialog()
+        Using hataBildirim As New HataBildirimForm()
+            Hangiislemde.Text = "Hata bildirim formu açık."
+            hataBildirim.ShowDialog()
+        End Using
     End Sub
     ''' <summary>
     ''' Açılışta otomatik güncelleme kontrolünün yapılıp yapılmayacağını döndürür.

@@ -163,8 +163,10 @@ Public Class Form3DGoster
 
         ' Pan modu bilgisi
         If isPanning Then
-            g.DrawString("PAN MODU AKTİF - Sağ tıklayıp sürükleyin",
-                         New Font("Arial", 9, FontStyle.Bold), Brushes.Red, 20, Me.ClientSize.Height - 30)
+            Using panFontu As New Font("Arial", 9, FontStyle.Bold)
+                g.DrawString("PAN MODU AKTİF - Sağ tıklayıp sürükleyin",
+                             panFontu, Brushes.Red, 20, Me.ClientSize.Height - 30)
+            End Using
         End If
 
         ' Debug bilgileri
@@ -178,13 +180,16 @@ Public Class Form3DGoster
         g.DrawString(offsetInfo, infoFont, Brushes.DarkBlue, 20, Me.ClientSize.Height - 65)
         g.DrawString(rotationInfo, infoFont, Brushes.DarkBlue, 20, Me.ClientSize.Height - 80)
         g.DrawString(commandInfo, infoFont, Brushes.DarkGreen, 20, Me.ClientSize.Height - 95)
+        infoFont.Dispose()
     End Sub
 
     Private Sub Draw3DTerrain(g As Graphics, centerX As Single, centerY As Single)
         ' arsaNoktalari must not be Nothing here.
         If arsaNoktalari.Count < 3 Then
-            g.DrawString("3D görüntülenecek nokta bulunamadı!", New Font("Arial", 12, FontStyle.Bold),
-                            Brushes.Red, centerX - 150, centerY - 20)
+            Using uyariFontu As New Font("Arial", 12, FontStyle.Bold)
+                g.DrawString("3D görüntülenecek nokta bulunamadı!", uyariFontu,
+                                Brushes.Red, centerX - 150, centerY - 20)
+            End Using
             Return
         End If
 
@@ -327,6 +332,7 @@ Public Class Form3DGoster
                 Dim smallFont = New Font("Arial", fontSize, FontStyle.Bold)
 
                 g.DrawString(displayName, smallFont, Brushes.DarkRed, centerPoint)
+                smallFont.Dispose()
 
                 ' TAK değerini de göster - Daha küçük
                 Dim tempPoint = CalculateCenter(baseBuildingPoints)
@@ -337,6 +343,7 @@ Public Class Form3DGoster
                 ' This font has only a 0.5 pt floor and no upper limit, so it grows with scale.
                 Dim tinyFont As New Font("Arial", Math.Max(0.5F, 1 * scale))
                 g.DrawString($"TAK: {temelAltKotu:F2}", tinyFont, Brushes.DarkBlue, kotPoint)
+                tinyFont.Dispose()
             End If
         End If
     End Sub
@@ -389,33 +396,45 @@ Public Class Form3DGoster
         g.FillRectangle(Brushes.White, rect)
         g.DrawRectangle(Pens.Black, rect)
 
+        Dim baslikFontu As New Font("Arial", 10, FontStyle.Bold)
+        Dim yaziFontu As New Font("Arial", 8)
         g.DrawString("3D Arazi Görünümü",
-                     New Font("Arial", 10, FontStyle.Bold), Brushes.Black, 30, 28)
+                     baslikFontu, Brushes.Black, 30, 28)
 
         Dim yPos As Integer = 50
 
         ' Tabii Zemin
-        g.FillRectangle(New SolidBrush(Color.FromArgb(120, Color.Blue)), 30, yPos, 15, 12)
+        Using firca As New SolidBrush(Color.FromArgb(120, Color.Blue))
+            g.FillRectangle(firca, 30, yPos, 15, 12)
+        End Using
         g.DrawRectangle(Pens.Blue, 30, yPos, 15, 12)
-        g.DrawString("Tabii Zemin (Ham)", New Font("Arial", 8), Brushes.Black, 50, yPos)
+        g.DrawString("Tabii Zemin (Ham)", yaziFontu, Brushes.Black, 50, yPos)
         yPos += 18
 
         ' Tesviye Kotu
-        g.FillRectangle(New SolidBrush(Color.FromArgb(120, Color.Green)), 30, yPos, 15, 12)
+        Using firca As New SolidBrush(Color.FromArgb(120, Color.Green))
+            g.FillRectangle(firca, 30, yPos, 15, 12)
+        End Using
         g.DrawRectangle(Pens.Green, 30, yPos, 15, 12)
-        g.DrawString("Tesviye Kotu", New Font("Arial", 8), Brushes.Black, 50, yPos)
+        g.DrawString("Tesviye Kotu", yaziFontu, Brushes.Black, 50, yPos)
         yPos += 18
 
         ' Bina Temelleri
-        g.FillRectangle(New SolidBrush(Color.FromArgb(150, Color.Red)), 30, yPos, 15, 12)
+        Using firca As New SolidBrush(Color.FromArgb(150, Color.Red))
+            g.FillRectangle(firca, 30, yPos, 15, 12)
+        End Using
         g.DrawRectangle(Pens.DarkRed, 30, yPos, 15, 12)
-        g.DrawString("Bina Temeli (TAK Tanımlı)", New Font("Arial", 8), Brushes.Black, 50, yPos)
+        g.DrawString("Bina Temeli (TAK Tanımlı)", yaziFontu, Brushes.Black, 50, yPos)
         yPos += 18
 
         ' Varsayılan TAK
-        g.FillRectangle(New SolidBrush(Color.FromArgb(150, Color.Orange)), 30, yPos, 15, 12)
+        Using firca As New SolidBrush(Color.FromArgb(150, Color.Orange))
+            g.FillRectangle(firca, 30, yPos, 15, 12)
+        End Using
         g.DrawRectangle(Pens.DarkOrange, 30, yPos, 15, 12)
-        g.DrawString("Bina Temeli (Varsayılan TAK)", New Font("Arial", 8), Brushes.Black, 50, yPos)
+        g.DrawString("Bina Temeli (Varsayılan TAK)", yaziFontu, Brushes.Black, 50, yPos)
+        baslikFontu.Dispose()
+        yaziFontu.Dispose()
     End Sub
 
     Private Sub DrawInstructions(g As Graphics)
@@ -424,8 +443,10 @@ Public Class Form3DGoster
         g.FillRectangle(Brushes.White, rect)
         g.DrawRectangle(Pens.Black, rect)
 
-        g.DrawString("Kullanım Kılavuzu",
-                     New Font("Arial", 10, FontStyle.Bold), Brushes.Black, Me.ClientSize.Width - 210, 28)
+        Using baslikFontu As New Font("Arial", 10, FontStyle.Bold)
+            g.DrawString("Kullanım Kılavuzu",
+                         baslikFontu, Brushes.Black, Me.ClientSize.Width - 210, 28)
+        End Using
 
         Dim instructions() As String = {
             "• Sol tık: 3D Döndürme",
@@ -437,10 +458,12 @@ Public Class Form3DGoster
         }
 
         Dim yPos As Integer = 48
+        Dim yaziFontu As New Font("Arial", 8)
         For Each instruction In instructions
-            g.DrawString(instruction, New Font("Arial", 8), Brushes.Black, Me.ClientSize.Width - 210, yPos)
+            g.DrawString(instruction, yaziFontu, Brushes.Black, Me.ClientSize.Width - 210, yPos)
             yPos += 16
         Next
+        yaziFontu.Dispose()
     End Sub
 
     ' Form yeniden boyutlandırıldığında
@@ -540,6 +563,8 @@ Public Class Form3DGoster
             Case Keys.P
                 ' Pan modunu toggle et
                 isPanning = Not isPanning
+                ' The pan starts from where the mouse is now, not from the last click.
+                lastMousePos = PointToClient(MousePosition)
                 Cursor = If(isPanning, Cursors.SizeAll, Cursors.Default)
                 Invalidate()
         End Select

@@ -192,6 +192,7 @@ Public Class RaporForm
 
             ' 9. MÜELLİF BİLGİ ALANI
             DrawMuellifBilgileri(g, x, y, panelGenislik)
+            g.Dispose()
 
             ' Çizimi PictureBox ile panele yerleştir
             Dim pictureBox As New PictureBox()
@@ -894,6 +895,9 @@ Public Class RaporForm
         ' Çizilecek sayfanın seçimi
 
         Static currentPage As Integer = 0
+        ' A page range chosen in the print dialog starts at its first page and ends after its last.
+        Dim ayarlar As PrinterSettings = CType(sender, PrintDocument).PrinterSettings
+        If ayarlar.PrintRange = PrintRange.SomePages AndAlso currentPage < ayarlar.FromPage - 1 Then currentPage = ayarlar.FromPage - 1
 
         Dim g As Graphics = e.Graphics
 
@@ -947,6 +951,10 @@ Public Class RaporForm
                 e.HasMorePages = False
                 currentPage = 0
         End Select
+        If ayarlar.PrintRange = PrintRange.SomePages AndAlso currentPage >= ayarlar.ToPage Then
+            e.HasMorePages = False
+            currentPage = 0
+        End If
     End Sub
 
     Private Sub DrawRaporSayfa1(g As Graphics, x As Integer, y As Integer, genislik As Integer)
@@ -1650,7 +1658,11 @@ Public Class RaporForm
             ' Ölçü metnini kenarın orta noktasına çiz
             g.FillRectangle(Brushes.White, ortaPoint.X - textSize.Width / 2 - 2, ortaPoint.Y - textSize.Height / 2 - 2, textSize.Width + 4, textSize.Height + 4)
             g.DrawRectangle(Pens.Black, ortaPoint.X - textSize.Width / 2 - 2, ortaPoint.Y - textSize.Height / 2 - 2, textSize.Width + 4, textSize.Height + 4)
-            g.DrawString(olcuMetni, font, New SolidBrush(renk), ortaPoint.X - textSize.Width / 2, ortaPoint.Y - textSize.Height / 2)
+            Using firca As New SolidBrush(renk)
+                g.DrawString(olcuMetni, font, firca, ortaPoint.X - textSize.Width / 2, ortaPoint.Y - textSize.Height / 2)
+            End Using
+            linePen.Dispose()
+            font.Dispose()
         Next
     End Sub
 
