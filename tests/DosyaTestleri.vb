@@ -64,6 +64,28 @@ Public Class DosyaTestleri
     End Sub
 
     <Fact>
+    Public Sub DXF_arka_plani_buyuk_Y_yi_yukarida_cizer()
+        ' Seven lines: the first at X 0, Y 500, the rest at X 200, Y 400. Only the first starts at X 0.
+        Dim yol = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dxf")
+        Dim kodlar As New List(Of String) From {"0", "SECTION", "2", "ENTITIES"}
+        For i = 0 To 6
+            kodlar.AddRange({"0", "LINE", "10", If(i = 0, "0", "200"), "20", If(i = 0, "500", "400"), "11", If(i = 0, "0", "200")})
+        Next
+        kodlar.AddRange({"0", "ENDSEC", "0", "EOF"})
+        File.WriteAllLines(yol, kodlar)
+        Dim satirlar As New List(Of Integer)
+        Calistir(Sub()
+                     Using p As New Panel With {.Size = New Size(600, 500)}, b = DXFReader.DXFArkaPlanYukle(yol, p)
+                         ' Its red start mark, at column 50 inside the red frame: Y 500 maps to row 50, Y 400 to row 250.
+                         For y = 20 To 480
+                             If b.GetPixel(50, y).ToArgb() = Color.Red.ToArgb() Then satirlar.Add(y)
+                         Next
+                     End Using
+                 End Sub, Dugme(DialogResult.OK))
+        Assert.InRange(satirlar.Average(), 45, 55)
+    End Sub
+
+    <Fact>
     Public Sub Kaydet_ozeti_sunucuya_gonderir_ac_projeyi_geri_getirir()
         Dim proje = Path.Combine(Path.GetTempPath(), "Ada.12." & Guid.NewGuid().ToString("N").Substring(0, 6) & ".hproje")
         Calistir(Sub()
