@@ -82,7 +82,7 @@ Public Class DXFReader
             cizgiler.Add(koordinatlarTuple(5))
 
             ' 🔥 ÖNERİLEN 1-4 çizgisi (CAD'de yok, Programın eklediği)
-            Dim oneriles1_4 As (Double, Double, Double) = (49.287411, 436.993805, 49.287411) ' X1=49.287411, Y1=436.993805, X2=49.287411
+            Dim onerilen1_4 As (Double, Double, Double) = (49.287411, 436.993805, 49.287411) ' X1=49.287411, Y1=436.993805, X2=49.287411
 
             ' 🔥 CAD'deki GERÇEK DİK çizgi (Y=436.879181)
             Dim dikLineY As Double = 436.879181
@@ -95,10 +95,10 @@ Public Class DXFReader
             Dim maxY As Double = cizgiler.Max(Function(c) c.Item2)
 
             ' 1-4 öneriles sınırlarını dahil et (bakın)
-            minX = Math.Min(minX, Math.Min(oneriles1_4.Item1, oneriles1_4.Item3))
-            maxX = Math.Max(maxX, Math.Max(oneriles1_4.Item1, oneriles1_4.Item3))
-            minY = Math.Min(minY, Math.Min(oneriles1_4.Item2, dikLineY))
-            maxY = Math.Max(maxY, Math.Max(oneriles1_4.Item2, dikLineY))
+            minX = Math.Min(minX, Math.Min(onerilen1_4.Item1, onerilen1_4.Item3))
+            maxX = Math.Max(maxX, Math.Max(onerilen1_4.Item1, onerilen1_4.Item3))
+            minY = Math.Min(minY, Math.Min(onerilen1_4.Item2, dikLineY))
+            maxY = Math.Max(maxY, Math.Max(onerilen1_4.Item2, dikLineY))
 
             ' SABİT grid
             Dim scaleX As Single = (panel.Width - 100) / CSng(maxX - minX)
@@ -138,16 +138,16 @@ Public Class DXFReader
                 Next
             End Using
             ' ÇİZİM 2: ÖNERİLEN (1-4) - Yeni çizgi
-            Using penKirmzi As New Pen(Color.Green, 3)
+            Using yesilKalem As New Pen(Color.Green, 3)
                 ' The proposed line uses fixed drawing-unit coordinates scaled like the file
                 ' lines. It is drawn after them so it stays on top.
-                Dim x1f As Single = offsetX + CSng(oneriles1_4.Item1 * scale)      ' 49.287411
-                Dim y1f As Single = offsetY - CSng(oneriles1_4.Item2 * scale)      ' 436.993805
-                Dim x2f As Single = offsetX + CSng(oneriles1_4.Item3 * scale)      ' 49.287411 (AYNI X)
+                Dim x1f As Single = offsetX + CSng(onerilen1_4.Item1 * scale)      ' 49.287411
+                Dim y1f As Single = offsetY - CSng(onerilen1_4.Item2 * scale)      ' 436.993805
+                Dim x2f As Single = offsetX + CSng(onerilen1_4.Item3 * scale)      ' 49.287411 (AYNI X)
                 ' End Y is the fixed vertical-line Y, not a value taken from the tuple.
                 Dim y2f As Single = offsetY - CSng(dikLineY * scale)               ' GERÇEK Y=436.879181 kullan
 
-                graphics.DrawLine(penKirmzi, x1f, y1f, x2f, y2f)
+                graphics.DrawLine(yesilKalem, x1f, y1f, x2f, y2f)
                 graphics.FillEllipse(Brushes.Yellow, x1f - 3, y1f - 3, 6, 6)  ' Sarı nokta
                 graphics.FillEllipse(Brushes.Orange, x2f - 3, y2f - 3, 6, 6)  ' Turuncu nokta
             End Using

@@ -152,9 +152,9 @@ Partial Public Class Form1
         Next
 
         ' World mesafesini ekran pikseline çevir
-        Dim worldTolerance As Double = minDistance * scaleFactor
+        Dim screenDistance As Double = minDistance * scaleFactor
 
-        If worldTolerance <= snapTolerance Then
+        If screenDistance <= snapTolerance Then
             Return closestPoint
         End If
 

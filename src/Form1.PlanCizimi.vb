@@ -509,9 +509,9 @@ Partial Public Class Form1
                 End If
             Else
                 ' Normal mod (taşıma modu aktif değil)
-                Dim blokTasfindClickedBlokResiyonu = FindClickedBlok(worldPoint, centerX, centerY)
-                If blokTasfindClickedBlokResiyonu.Item1 Then
-                    BlokTemelAltKotuGir(blokTasfindClickedBlokResiyonu.Item2)
+                Dim findClickedBlokResult = FindClickedBlok(worldPoint, centerX, centerY)
+                If findClickedBlokResult.Item1 Then
+                    BlokTemelAltKotuGir(findClickedBlokResult.Item2)
                 Else
                     Dim noktaSecimi = FindClickedNokta(worldPoint, centerX, centerY)
                     If noktaSecimi.Item1 Then

@@ -86,7 +86,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles WwwzalvovianetToolStripMenuItem1.Click
+    Private Sub WwwzalvovianetToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles WwwzalvovianetToolStripMenuItem1.Click
         System.Diagnostics.Process.Start("cmd", "/c start https://www.yazilim.example")
     End Sub
 

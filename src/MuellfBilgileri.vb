@@ -16,9 +16,9 @@ Public Class MuellfBilgileri
             Dim bilgiler = RegistryHelper.TumBilgileriOku()
 
             ' Registry'den okunan bilgileri formun TextBox'larına yükle
-            If Not String.IsNullOrEmpty(bilgiler.Item3) Then TxtMimar.Text = bilgiler.Item3
-            If Not String.IsNullOrEmpty(bilgiler.Item4) Then txtINSMUH.Text = bilgiler.Item4
-            If Not String.IsNullOrEmpty(bilgiler.Item5) Then txtHARITAMUH.Text = bilgiler.Item5
+            If Not String.IsNullOrEmpty(bilgiler.mimar) Then TxtMimar.Text = bilgiler.mimar
+            If Not String.IsNullOrEmpty(bilgiler.insaatMuh) Then txtINSMUH.Text = bilgiler.insaatMuh
+            If Not String.IsNullOrEmpty(bilgiler.haritaMuh) Then txtHARITAMUH.Text = bilgiler.haritaMuh
 
         Catch ex As Exception
         End Try

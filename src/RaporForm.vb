@@ -655,10 +655,10 @@ Public Class RaporForm
 
     Private Function DrawDetayliBlokTablolari(g As Graphics, x As Integer, y As Integer, genislik As Integer) As Integer
         ' Bina bloklarını grupla
-        Dim etkilenebilirBinalar As List(Of NoktaBilgisi) = noktaBilgileri.Where(Function(n) n.NoktaTipi = "Bina").ToList()
-        Dim etkilenebilirBlokGruplari = etkilenebilirBinalar.GroupBy(Function(n) n.BlokAdi).ToList()
+        Dim binaNoktalari As List(Of NoktaBilgisi) = noktaBilgileri.Where(Function(n) n.NoktaTipi = "Bina").ToList()
+        Dim blokGruplari = binaNoktalari.GroupBy(Function(n) n.BlokAdi).ToList()
 
-        If etkilenebilirBlokGruplari.Count = 0 Then Return y ' Blok yoksa işlem yapma
+        If blokGruplari.Count = 0 Then Return y ' Blok yoksa işlem yapma
 
         Dim fontBaslik As New Font("Times New Roman", 16, FontStyle.Bold)
         Dim fontMetin As New Font("Times New Roman", 9, FontStyle.Regular)
@@ -675,7 +675,7 @@ Public Class RaporForm
         Dim sutunGenislik As Integer = tabloGenislik \ 6 ' Tam eşit 6 parçaya böl
         Dim satirYukseklik As Integer = 22
 
-        For Each blokGrup In etkilenebilirBlokGruplari
+        For Each blokGrup In blokGruplari
             Dim blokAdi As String = blokGrup.Key
 
             ' Sadece en az üç köşesi olan bloklar için göster
@@ -1178,10 +1178,10 @@ Public Class RaporForm
         g.DrawString("6. DETAYLI BLOK HESAPLAMALARI", fontBaslik, Brushes.Black, x, y)
         y += 40
 
-        Dim etkilenebilirBinalar As List(Of NoktaBilgisi) = noktaBilgileri.Where(Function(n) n.NoktaTipi = "Bina").ToList()
-        Dim etkilenebilirBlokGruplari = etkilenebilirBinalar.GroupBy(Function(n) n.BlokAdi).ToList()
+        Dim binaNoktalari As List(Of NoktaBilgisi) = noktaBilgileri.Where(Function(n) n.NoktaTipi = "Bina").ToList()
+        Dim blokGruplari = binaNoktalari.GroupBy(Function(n) n.BlokAdi).ToList()
 
-        For Each blokGrup In etkilenebilirBlokGruplari
+        For Each blokGrup In blokGruplari
             Dim blokAdi As String = blokGrup.Key
 
             If binaBloklari.ContainsKey(blokAdi) AndAlso binaBloklari(blokAdi).Count > 2 Then
