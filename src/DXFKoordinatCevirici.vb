@@ -20,8 +20,6 @@ Public Class DXFKoordinatCevirici
                                           dxfMinX As Double, dxfMinY As Double,
                                           dxfMaxX As Double, dxfMaxY As Double) As PointF
 
-        Dim sonuc As PointF
-
         ' dxfMaxX must exceed dxfMinX and dxfMaxY must exceed dxfMinY. Equal values divide by zero
         ' and give infinite or NaN coordinates.
         Dim xOran As Double = panelGenislik / (dxfMaxX - dxfMinX)
@@ -41,8 +39,7 @@ Public Class DXFKoordinatCevirici
         ' up right or below, not centred.
         ekranY += CSng(panelYukseklik * 0.05)
 
-        sonuc = New PointF(ekranX, ekranY)
-        Return sonuc
+        Return New PointF(ekranX, ekranY)
 
     End Function
 End Class

@@ -178,7 +178,7 @@ Partial Public Class Form1
             Dim projePath As String = $"{userId}/projeler/{safeProjeAdi}"
 
             ' Firebase'e kaydet
-            Dim success As Boolean = Await firebaseService.PutDataAsync(projePath, firebaseData)
+            Await firebaseService.PutDataAsync(projePath, firebaseData)
         Catch ex As Exception
         End Try
     End Function

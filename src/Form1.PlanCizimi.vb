@@ -36,7 +36,7 @@ Partial Public Class Form1
         Next
         ' Tüm snap noktalarını çiz
         For Each snapPt In snapPoints
-            Dim screenPoint = WorldToScreen(New PointF(snapPt.X, snapPt.Y), centerX, centerY)
+            Dim screenPoint = WorldToScreen(snapPt, centerX, centerY)
             g.FillRectangle(Brushes.Red, screenPoint.X - 2, screenPoint.Y - 2, 4, 4)
         Next
 

@@ -359,7 +359,7 @@ Partial Public Class Form1
 
             ' Her noktayı ekle
             For Each point In polyline.Points
-                dxEntity.Points.Add(New PointD(CDbl(point.X), CDbl(point.Y)))
+                dxEntity.Points.Add(New PointD(point.X, point.Y))
             Next
 
             entities.Add(dxEntity)
@@ -492,12 +492,11 @@ Partial Public Class Form1
                 If String.IsNullOrEmpty(line) Then Continue While
 
                 ' Kod satırı mı? (sayı kontrolü)
-                Dim temp As String = line
                 Dim codeNum As Integer = 0
                 ' DXF is read as code/value line pairs. A line that parses as an integer is taken
                 ' as a group code, and the next line is consumed as its value. Lines that do not
                 ' parse are skipped.
-                If Integer.TryParse(temp, codeNum) Then
+                If Integer.TryParse(line, codeNum) Then
                     currentCode = line
                     If Not reader.EndOfStream Then
                         currentValue = reader.ReadLine()?.Trim()

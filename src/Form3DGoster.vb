@@ -335,8 +335,7 @@ Public Class Form3DGoster
                 smallFont.Dispose()
 
                 ' TAK değerini de göster - Daha küçük
-                Dim tempPoint = CalculateCenter(baseBuildingPoints)
-                Dim kotPoint As PointF = tempPoint
+                Dim kotPoint As PointF = CalculateCenter(baseBuildingPoints)
                 ' Places the level label 2×scale pixels below the name.
                 kotPoint.Y += 2 * scale ' Dinamik offset
 
@@ -385,10 +384,10 @@ Public Class Form3DGoster
 
         ' These are vertex means, not the area centroid, so clustered corners pull the label
         ' toward them.
-        Dim sumX As Single = points.Average(Function(p) p.X)
-        Dim sumY As Single = points.Average(Function(p) p.Y)
+        Dim ortalamaX As Single = points.Average(Function(p) p.X)
+        Dim ortalamaY As Single = points.Average(Function(p) p.Y)
 
-        Return New PointF(CSng(sumX), CSng(sumY))
+        Return New PointF(ortalamaX, ortalamaY)
     End Function
 
     Private Sub DrawLegend(g As Graphics)

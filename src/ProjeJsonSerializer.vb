@@ -49,8 +49,7 @@ Public Class ProjeJsonSerializer
 
             Dim json As String = File.ReadAllText(filePath, Encoding.UTF8)
             ' A file holding only the JSON literal null also yields Nothing.
-            Dim proje As HafriyatProjesi = JsonSerializer.Deserialize(Of HafriyatProjesi)(json, JsonOptions)
-            Return proje
+            Return JsonSerializer.Deserialize(Of HafriyatProjesi)(json, JsonOptions)
         Catch ex As Exception
             Throw New Exception($"Proje yüklenirken hata oluştu: {ex.Message}", ex)
         End Try

@@ -113,12 +113,6 @@ Public Class RaporForm
             End If
         Next
 
-        ' Dinamik temel alt kotu (dict'ten al, yoksa 0)
-        Dim temelAltKotu As Double = 0.0
-        If blokTemelAltKotlari.Count > 0 Then
-            temelAltKotu = blokTemelAltKotlari.Values.First()
-        End If
-
         ' Every total in the quantities table comes from this result. Nothing in this form
         ' recomputes them.
         kaziSonuc = KaziDolguHesapMotoru.Hesapla(noktaBilgileri, olcek, blokTemelAltKotlari)
@@ -959,11 +953,9 @@ Public Class RaporForm
 
     Private Sub DrawRaporSayfa1(g As Graphics, x As Integer, y As Integer, genislik As Integer)
         ' Sayfa 1: Üst Başlık + İçindekiler + Kısaltmalar ve Açıklamalar
-        Dim currentY As Integer = y
-
         ' Üst bilgi
-        DrawProfesyonelUstBilgiForPrint(g, x, currentY, genislik)
-        y = currentY + 130 ' Üst bilgi yüksekliği + boşluk
+        DrawProfesyonelUstBilgiForPrint(g, x, y, genislik)
+        y += 130 ' Üst bilgi yüksekliği + boşluk
 
         ' İçindekiler
         Dim fontBaslik As New Font("Times New Roman", 16, FontStyle.Bold)
@@ -1092,11 +1084,9 @@ Public Class RaporForm
 
     Private Sub DrawRaporSayfa2(g As Graphics, x As Integer, y As Integer, genislik As Integer)
         ' Sayfa 2: Üst Başlık + Vaziyet Planı + Kazı/Dolgu
-        Dim currentY As Integer = y
-
         ' Üst bilgi
-        DrawProfesyonelUstBilgiForPrint(g, x, currentY, genislik)
-        y = currentY + 130
+        DrawProfesyonelUstBilgiForPrint(g, x, y, genislik)
+        y += 130
 
         ' 2. VAZİYET PLANI
         Dim fontBaslik As New Font("Times New Roman", 16, FontStyle.Bold)
@@ -1119,11 +1109,9 @@ Public Class RaporForm
 
     Private Sub DrawRaporSayfa3(g As Graphics, x As Integer, y As Integer, genislik As Integer)
         ' Sayfa 3: Üst Başlık + Arsa Özet + Blok Özet
-        Dim currentY As Integer = y
-
         ' Üst bilgi
-        DrawProfesyonelUstBilgiForPrint(g, x, currentY, genislik)
-        y = currentY + 130
+        DrawProfesyonelUstBilgiForPrint(g, x, y, genislik)
+        y += 130
 
         ' 4. ARSA ÖZET BİLGİLERİ
         Dim fontBaslik As New Font("Times New Roman", 16, FontStyle.Bold)
@@ -1169,9 +1157,8 @@ Public Class RaporForm
 
     Private Sub DrawRaporSayfa4(g As Graphics, x As Integer, y As Integer, genislik As Integer)
         ' Sayfa 4: Üst Başlık + Detaylı Bloklar + Müellif Bilgileri
-        Dim currentY As Integer = y
-        DrawProfesyonelUstBilgiForPrint(g, x, currentY, genislik)
-        y = currentY + 130
+        DrawProfesyonelUstBilgiForPrint(g, x, y, genislik)
+        y += 130
 
         ' 6. DETAYLI BLOK HESAPLAMALARI
         Dim fontBaslik As New Font("Times New Roman", 16, FontStyle.Bold)
@@ -1343,7 +1330,7 @@ Public Class RaporForm
             ' DXF polyline'larını ekle
             For Each polyline In dxfData.Polylines
                 For Each point In polyline.Points
-                    tumNoktalar.Add(New PointF(point.X, point.Y))
+                    tumNoktalar.Add(point)
                 Next
             Next
         End If
@@ -1400,8 +1387,8 @@ Public Class RaporForm
             For Each polyline In dxfData.Polylines
                 If polyline.Points.Count > 1 Then
                     For i As Integer = 0 To polyline.Points.Count - 2
-                        Dim p1 = worldToScreen(New PointF(polyline.Points(i).X, polyline.Points(i).Y))
-                        Dim p2 = worldToScreen(New PointF(polyline.Points(i + 1).X, polyline.Points(i + 1).Y))
+                        Dim p1 = worldToScreen(polyline.Points(i))
+                        Dim p2 = worldToScreen(polyline.Points(i + 1))
                         g.DrawLine(Pens.Black, p1, p2)
                     Next
                 End If
@@ -1442,9 +1429,6 @@ Public Class RaporForm
         ' Ana ARSA için de göster
         If arsaNoktalari IsNot Nothing AndAlso arsaNoktalari.Count > 2 Then
             Try
-                ' Arsa alanını gerçek fiziksel değere çevir
-                Dim arsaAlani As Double = CalculatePolygonArea(arsaNoktalari)
-                Dim gercekArsaAlani As Double = arsaAlani * (olcek * olcek)
                 DrawBlokAdiForReport(g, "ARSA", arsaNoktalari, worldToScreen)
             Catch ex As Exception
                 ' Hata olursa çizimi atla
