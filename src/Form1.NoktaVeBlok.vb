@@ -3,30 +3,6 @@ Imports Newtonsoft.Json
 Partial Public Class Form1
     Inherits Form
 
-#Region "Alanlar ve Nitelikler"
-
-    ' Çizim ve dönüşüm değişkenleri
-
-    ' Nokta verileri
-
-    ' Çizim modu
-
-    ' Blok ve hesaplanms deişkenleri
-
-    ' DXF birim değişkeni
-
-    ' Yeni: DXF dosyasındaki orijinal veriyi saklamak için
-
-    ' Yeni: Taşıma modu değişkenleri
-
-    ' YENİ: Blok isim yazılarının konumunu saklamak için
-
-    ' YENİ: World koordinatında kalem yazı konumları için (Zoom'dan etkilenmez)
-
-    ' İşlem geçmişi için stack
-
-#End Region
-
 #Region "Event Handler Metodları"
 
     ''' <summary>
@@ -476,7 +452,7 @@ Partial Public Class Form1
         ' Uzaklaştırma
         scaleFactor /= 1.2
 
-        ' YENİ: Blok isim yazılarının konumlarını ölçeklemeye göre güncelle
+        ' Blok isim yazılarının konumlarını ölçeklemeye göre güncelle
         ScaleBlockTextPositions(oldScaleFactor, scaleFactor)
 
         Panel_Vaziyet.Invalidate()

@@ -4,13 +4,6 @@ Imports System.Drawing.Imaging
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region "Değişkenler"
-#End Region
-
-#Region "Tasima"
-    'Tasima kısmı için
-#End Region
-
     Private Sub Panel_Vaziyet_Paint(sender As Object, e As PaintEventArgs) Handles Panel_Vaziyet.Paint
         Dim g As Graphics = e.Graphics
         g.SmoothingMode = SmoothingMode.AntiAlias
@@ -204,7 +197,7 @@ Partial Public Class Form1
 
             If olcek = "x" Then
                 ' X verilmişse ölçek 200
-                Return 200
+                Return dxfScale
             End If
 
             ' Sayısal değerse ölçek dönüşümü yap

@@ -20,17 +20,17 @@ Partial Public Class Form1
             btnRapor.Enabled = False
         End If
 
-        ' Panele Mouse scroll eklentisi - v1.28 (Smart Mouse Wheel Zoom)
+        ' Panele Mouse scroll eklentisi (Smart Mouse Wheel Zoom)
         AddHandler Panel_Vaziyet.MouseWheel, AddressOf Panel_Vaziyet_MouseWheel
 
-        ' ⭐ YENİ: Entities listesini başlat - v1.29.7
+        ' Entities listesini başlat
         entities = New List(Of DXEntity)
 
-        ' Bina blokları sistemini başlat - v1.30
+        ' Bina blokları sistemini başlat
         binaBloklari.Add("A Blok", New List(Of System.Drawing.PointF))
         mevcutBinaBlokAdi = "A Blok"
 
-        ' Undo/Redo sistemlerini başlat - v2.0 #31
+        ' Undo/Redo sistemlerini başlat
         noktaGecmisi = New Stack(Of (IslemTipi, String, System.Drawing.PointF, Integer, NoktaBilgisi, NoktaBilgisi, (Double, Double)))()
 
         ' Çift tamponlara ayarla
@@ -39,10 +39,10 @@ Partial Public Class Form1
         ' SplitPanel genişliğini ayarla
         SplitPanelGenisliginiAyarla()
 
-        ' Menü güncelleme metni - v1.29.11
+        ' Menü güncelleme metni
         MenuGuncellemeMetniniGuncelle()
 
-        ' Açılış Güncelleme Kontrolü yapılacak mı? - v2.20
+        ' Açılış Güncelleme Kontrolü yapılacak mı?
         If AcilistaGuncellemeKontroluYapilacakMi() Then
             ' UI hazır olduktan sonra güncelleme kontrolü yap
             BeginInvoke(New Action(Sub() CheckForUpdatesAsync(False, False)))
@@ -75,7 +75,7 @@ Partial Public Class Form1
                 MessageBoxIcon.Question)
 
             If result = DialogResult.Yes Then
-                ' Projeyi tamamen temizle - v2.9
+                ' Projeyi tamamen temizle
                 ProjeyiTemizle()
 
                 ' Mevcut dosya yolunu sıfırla
@@ -134,7 +134,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub FarkliKaydetToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FarkliKaydetToolStripMenuItem.Click
-        ' Yeni dosya yolu sormak için mevcutProjeDosyasi'nı temizle - v1.29.12
+        ' Yeni dosya yolu sormak için mevcutProjeDosyasi'nı temizle
         mevcutProjeDosyasi = String.Empty
 
         ' Diğer kaydet işlemlerini yap
@@ -275,13 +275,13 @@ Partial Public Class Form1
             YukleProjeBilgileri(proje)
             YukleMuellifBilgileri(proje)
 
-            ' ⭐ ÇÖZÜM: DXF bounds değerlerini doğru şekilde set et - v1.27.38
+            ' DXF bounds değerlerini doğru şekilde set et
             ' DXF verilerini entities'e dönüştür ve bounds set et
             If dxfData IsNot Nothing Then
                 entities.Clear()
                 ConvertDXFDataToEntities()
 
-                ' ⭐ DÜZELTME: "0,0 sorunu" - bounds set et
+                ' "0,0 sorunu" - bounds set et
                 dxfMinX = dxfData.MinX
                 dxfMaxX = dxfData.MaxX
                 dxfMinY = dxfData.MinY
@@ -327,7 +327,7 @@ Partial Public Class Form1
 
     End Sub
 
-    ' DXF verilerini Entity (Varlık) yapısına dönüştür ⭐ YENİ: v1.29.7
+    ' DXF verilerini Entity (Varlık) yapısına dönüştür
     Private Sub ConvertDXFDataToEntities()
         ' Only lines, circles and polylines are rebuilt here. Lines get two points, circles get a
         ' centre and a radius but no points, and polylines copy their points as Double.
@@ -336,7 +336,7 @@ Partial Public Class Form1
         ' Entities listesini temizle
         entities.Clear()
 
-        ' ⭐ Lines (Çizgiler) → Entity
+        ' Lines (Çizgiler) → Entity
         For Each line In dxfData.Lines
             Dim dxEntity As New DXEntity() With {.Type = EntityType.LINE}
             dxEntity.Points.Add(New PointD(line.StartX, line.StartY))
@@ -344,7 +344,7 @@ Partial Public Class Form1
             entities.Add(dxEntity)
         Next
 
-        ' ⭐ Circles (Çemberler) → Entity
+        ' Circles (Çemberler) → Entity
         For Each circle In dxfData.Circles
             Dim dxEntity As New DXEntity() With {.Type = EntityType.CIRCLE}
             dxEntity.CenterX = circle.CenterX
@@ -353,7 +353,7 @@ Partial Public Class Form1
             entities.Add(dxEntity)
         Next
 
-        ' ⭐ Polylines → Entity
+        ' Polylines → Entity
         For Each polyline In dxfData.Polylines
             Dim dxEntity As New DXEntity() With {.Type = EntityType.POLYLINE}
 
@@ -373,7 +373,7 @@ Partial Public Class Form1
         arsaNoktalari.Clear()
         binaBloklari.Clear()
 
-        ' ⭐ KRITIK: Bina blokları dictionary'sini "A Blok" ile initialize et - v1.29.11
+        ' Bina blokları dictionary'sini "A Blok" ile initialize et
         ' Form1_Load'ta yapılıyor, ama yükleme sırasında cleared oluyor
         ' Bu yüzden yeniden initialize etmek gerekli
         binaBloklari.Add("A Blok", New List(Of System.Drawing.PointF))
@@ -398,7 +398,7 @@ Partial Public Class Form1
         ' Nothing still sees data.
         dxfData = New DXFData()
 
-        ' ⭐ FIX: 0,0 bounds sorunu v1.29.11 - Default değerler set et
+        ' 0,0 bounds sorunu - Default değerler set et
         dxfMinX = 0.0
         dxfMaxX = 100.0
         dxfMinY = 0.0
@@ -406,7 +406,7 @@ Partial Public Class Form1
         snapPoints.Clear()
         currentSnapPoint = Nothing
 
-        ' ⭐ FIX: ScaleFactor'ü de default değere sıfırla
+        ' ScaleFactor'ü de default değere sıfırla
         scaleFactor = 1.0
         offsetX = 0.0
         offsetY = 0.0

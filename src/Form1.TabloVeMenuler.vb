@@ -4,11 +4,6 @@ Imports System.Net
 Partial Public Class Form1
     Inherits Form
 
-    ' Bina blokları için veri yapıları
-
-    ' Undo için işlem geçmişi
-
-
     Private Sub YukleProjeBilgileri(proje As HafriyatProjesi)
         Try
             If Not String.IsNullOrEmpty(proje.Il) Then
@@ -148,7 +143,6 @@ Partial Public Class Form1
             dgNOKTALAR.Columns("TesviyeKotu").ReadOnly = False
 
             ' Arka plan rengini normale döndür
-            dgNOKTALAR.DefaultCellStyle.BackColor = Color.White
             dgNOKTALAR.DefaultCellStyle.BackColor = Color.White
             Hangiislemde.Text = "Tablo düzenlemeye açık"
         End If
@@ -384,7 +378,6 @@ Partial Public Class Form1
                     ElseIf arsaKotFarki < 0 Then
                         Dim dolgulacakArsaHacmi As Double = netArsaAlani * Math.Abs(arsaKotFarki)
                         arsaDolgu += dolgulacakArsaHacmi
-                    Else
                     End If
                 End If
             End If
@@ -504,8 +497,7 @@ Partial Public Class Form1
             Dim ayar = RegistryHelper.Oku("GuncellemeKontrolu")
             ' Only "YAP" in any letter case enables the check. A missing value, any other value or
             ' a read error means no check.
-            If ayar IsNot Nothing AndAlso (ayar.Equals("YAP", StringComparison.OrdinalIgnoreCase) Or
-                                           ayar.Equals("yap", StringComparison.OrdinalIgnoreCase)) Then
+            If ayar IsNot Nothing AndAlso ayar.Equals("YAP", StringComparison.OrdinalIgnoreCase) Then
                 Return True
             End If
         Catch ex As Exception
@@ -594,7 +586,7 @@ Partial Public Class Form1
             ' The first argument after the executable path is taken as the file. Surrounding
             ' quotes are trimmed and the extension is compared case-insensitively.
             Dim filePath = args(1).Trim().Trim(""""c)
-            If filePath.ToLower().EndsWith(".hproje") AndAlso File.Exists(filePath) Then
+            If filePath.ToLower().EndsWith(projeDosyaUzantisi) AndAlso File.Exists(filePath) Then
                 Try
                     ProjeyiYukle(filePath)
                 Catch ex As Exception

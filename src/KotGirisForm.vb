@@ -99,7 +99,6 @@ Public Class KotGirisForm
             End If
             TabiiZeminKotu = tabii
             TesviyeKotu = tesviye
-        Else
         End If
     End Sub
     
