@@ -488,9 +488,9 @@ Partial Public Class Form1
                     If Not blokTextWorldPositions.ContainsKey(tasinanBlokAdi) Then
                         ' İlk kez taşınıyorsa: mevcut yazı konumunu orijinal blok merkezinden al
                         Dim noktalar = binaBloklari(tasinanBlokAdi)
-                        Dim centerX2 = noktalar.Average(Function(p) p.X)
-                        Dim centerY2 = noktalar.Average(Function(p) p.Y)
-                        blokTextWorldPositions.Add(tasinanBlokAdi, New PointF(centerX2, centerY2))
+                        Dim blokMerkeziX = noktalar.Average(Function(p) p.X)
+                        Dim blokMerkeziY = noktalar.Average(Function(p) p.Y)
+                        blokTextWorldPositions.Add(tasinanBlokAdi, New PointF(blokMerkeziX, blokMerkeziY))
                     End If
 
                     Hangiislemde.Text = $"Taşıma başladı: {tasinanBlokAdi}"
@@ -566,9 +566,9 @@ Partial Public Class Form1
                     textWorldPos = blokTextWorldPositions(blok.Key)
                 Else
                     ' Orijinal blok merkezi hesapla
-                    Dim centerX2 = blok.Value.Average(Function(p) p.X)
-                    Dim centerY2 = blok.Value.Average(Function(p) p.Y)
-                    textWorldPos = New PointF(centerX2, centerY2)
+                    Dim blokMerkeziX = blok.Value.Average(Function(p) p.X)
+                    Dim blokMerkeziY = blok.Value.Average(Function(p) p.Y)
+                    textWorldPos = New PointF(blokMerkeziX, blokMerkeziY)
                 End If
 
                 Dim textScreenPos = WorldToScreen(textWorldPos, centerX, centerY)

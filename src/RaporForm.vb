@@ -1180,8 +1180,8 @@ Public Class RaporForm
                 End If
 
                 Dim blokBaslik As String = $"{blokAdi} - Alan: {blokAlani:F2} m² - TAK: {temelAlt:F2} m"
-                Dim fontBaslik2 As New Font("Times New Roman", 12, FontStyle.Bold)
-                g.DrawString(blokBaslik, fontBaslik2, Brushes.DarkBlue, x, y)
+                Dim fontBlokBaslik As New Font("Times New Roman", 12, FontStyle.Bold)
+                g.DrawString(blokBaslik, fontBlokBaslik, Brushes.DarkBlue, x, y)
                 y += 25
 
                 ' All points of the block are listed here, with no ten-row cap. Long blocks run
